@@ -13,6 +13,7 @@ Module modMT0322_Main
     Sub Main()
         Dim strMSG As String = ""
 
+        gobjCommDB = New clsCommDB.mclsCommDB
         'start message
         If fncStartMain() = False Then Exit Sub
 
@@ -23,8 +24,8 @@ Module modMT0322_Main
             Exit Sub
         End If
 
-        ' Blocks until SelectForm closes.
-        Application.Run(New SelectForm)
+        ' Blocks until frmMT0322 closes.
+        Application.Run(New frmMT0322)
 
     End Sub
 

@@ -1,0 +1,19 @@
+#!/bin/bash
+# Builds everything and runs every test (headless: the forms open under Xvfb).
+set -e
+cd "$(dirname "$0")"
+dotnet build MT0322.slnx -v q -nologo
+export MONO_IOMAP=all
+set +e
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net462/xunit.console.exe" \
+    tests/bin/Debug/net48/MT0322.Tests.dll -parallel none -noshadow | tee /tmp/mt0322-test.log
+rc=${PIPESTATUS[0]}
+python3 - <<'PY'
+import re
+t = open('/tmp/mt0322-test.log', errors='replace').read()
+m = re.search(r'Total: (\d+), Errors: (\d+), Failed: (\d+), Skipped: (\d+)', t)
+if m:
+    total, err, failed, skipped = map(int, m.groups())
+    print(f"{total - failed - skipped} passed, {failed + err} failed, {skipped} skipped")
+PY
+exit $rc
