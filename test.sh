@@ -5,8 +5,10 @@ cd "$(dirname "$0")"
 dotnet build MT0322.slnx -v q -nologo
 export MONO_IOMAP=all
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net462/xunit.console.exe" \
-    tests/bin/Debug/net48/MT0322.Tests.dll -parallel none -noshadow | tee /tmp/mt0322-test.log
+# The runner is copied beside the tests so that Application.StartupPath is the program's folder (INI, schema, seed).
+OUT=tests/bin/Debug/net48
+cp -u "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net462/* "$OUT"/
+(cd "$OUT" && xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe MT0322.Tests.dll -parallel none -noshadow "$@") | tee /tmp/mt0322-test.log
 rc=${PIPESTATUS[0]}
 python3 - <<'PY'
 import re
