@@ -1,0 +1,7 @@
+Option Strict Off
+Option Explicit On
+
+Public Class frmLabelList
+    Inherits Form
+    Public gintOutLabel As Integer
+End Class

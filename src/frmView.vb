@@ -1,0 +1,7 @@
+Option Strict Off
+Option Explicit On
+
+Public Class frmView
+    Inherits Form
+    Friend Viewer1 As Global.DataDynamics.ActiveReports.Viewer.Viewer
+End Class
