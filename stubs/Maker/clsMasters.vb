@@ -1,10 +1,52 @@
-' Stand-in for the maker's master-table classes (clsTANTO ... clsTAGTR).
+' Stand-in for the maker's master-table classes (clsTANTO ... clsTAGTR): each reads its table by key through mcnnMate.
 Option Strict Off
 Option Explicit On
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Data
 Imports System.Data.OracleClient
+Imports System.Text.RegularExpressions
+
+' マスター読込の共通部分
+Friend Module modMasterDB
+    ' :P0, :P1 ... に objKeys を入れて SELECT する
+    Friend Function fncSelect(ByVal cnn As OracleConnection, ByVal strSQL As String, ByVal ParamArray objKeys() As Object) As OracleDataReader
+        Dim cmd As New OracleCommand(strSQL, cnn)
+        For i As Integer = 0 To objKeys.Length - 1
+            cmd.Parameters.AddWithValue("P" & i.ToString(), objKeys(i))
+        Next
+        Return cmd.ExecuteReader()
+    End Function
+
+    ' 1行目を objTarget（構造体は箱に入れて渡す）へ入れて返す。行が無いか失敗なら Nothing
+    Friend Function fncGetRow(ByVal cnn As OracleConnection, ByVal objTarget As Object, ByVal strSQL As String, ByVal ParamArray objKeys() As Object) As Object
+        Try
+            Dim rdr As OracleDataReader = fncSelect(cnn, strSQL, objKeys)
+            If Not rdr.Read() Then Return Nothing
+            Return fncFill(objTarget, rdr)
+        Catch ex As Exception
+            Console.Error.WriteLine(ex.Message & " : " & strSQL)
+            Return Nothing
+        End Try
+    End Function
+
+    ' 列はフィールド名から接頭辞(mint, mlng, mdec, mstr)を除いた名前のものを入れる（mdecTEIKA ← TEIKA）
+    Friend Function fncFill(ByVal objTarget As Object, ByVal rdr As OracleDataReader) As Object
+        ' 構造体は ValueType で持って箱のまま書き換える（Object のままだと VB が写しを作る）
+        Dim vt As ValueType = TryCast(objTarget, ValueType)
+        For Each fld As Reflection.FieldInfo In objTarget.GetType().GetFields()
+            Dim strCol As String = Regex.Replace(fld.Name, "^m(int|lng|dec|str)", "")
+            For i As Integer = 0 To rdr.FieldCount - 1
+                If String.Compare(rdr.GetName(i), strCol, True) <> 0 Then Continue For
+                Dim objValue As Object = If(fld.FieldType Is GetType(String), "", Activator.CreateInstance(fld.FieldType))
+                If Not rdr.IsDBNull(i) Then objValue = Convert.ChangeType(rdr(i), fld.FieldType)
+                If vt IsNot Nothing Then fld.SetValue(vt, objValue) Else fld.SetValue(objTarget, objValue)
+            Next
+        Next
+        If vt IsNot Nothing Then Return vt
+        Return objTarget
+    End Function
+End Module
 
 Namespace Global.clsTANTO
     Public Class mclsTANTO
@@ -15,8 +57,9 @@ Namespace Global.clsTANTO
         Public mintPassWord As Integer
         Public mstrTANTO_Name As String
         Public mintLevel As Integer
+        '担当者：名前・パスワード・レベル
         Public Function fncTANTO_Check() As Boolean
-            Throw New NotImplementedException()
+            Return fncGetRow(mcnnMate, Me, "SELECT NM AS TANTO_Name, PASSWORD AS PassWord, TLEVEL AS Level FROM TANTO WHERE KAISYA = :P0 AND CD = :P1", mintKAISYA, mlngCD) IsNot Nothing
         End Function
     End Class
 End Namespace
@@ -67,18 +110,28 @@ Namespace Global.clsSYOHN
         End Structure
         Public mcnnMate As OracleConnection
         Public mobjcommDB As Global.clsCommDB.mclsCommDB
-        Public mudtSYOHN() As Data
-        Public mintSyohnTenpoLock As Integer
+        Public mudtSYOHN(0) As Data
+        Public mintSyohnTenpoLock As Integer              ' 1: 商品は店舗 0 のものを共用
         Public mintKaisya As Integer
         Public mintTenpo As Integer
         Public mlngCd As Long
         Public Sub sub商品_Clear_All()
+            ReDim mudtSYOHN(0)
         End Sub
+        '商品：キー（会社・店舗・コード）は mudtSYOHN(0)、結果も mudtSYOHN(0)
         Public Function fnc商品_get() As Boolean
-            Throw New NotImplementedException()
+            With mudtSYOHN(0)
+                Dim obj As Object = fncGetRow(mcnnMate, mudtSYOHN(0), "SELECT * FROM SYOHN WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2",
+                                              .mintKAISYA, If(mintSyohnTenpoLock = 1, 0, .mintTENPO), .mlngCD)
+                If obj Is Nothing Then Return False
+                mudtSYOHN(0) = obj
+            End With
+            Return True
         End Function
         Public Function fncSyohn_Check() As Boolean
-            Throw New NotImplementedException()
+            Dim rdr As OracleDataReader = fncSelect(mcnnMate, "SELECT CD FROM SYOHN WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2",
+                                                    mintKaisya, If(mintSyohnTenpoLock = 1, 0, mintTenpo), mlngCd)
+            Return rdr.Read()
         End Function
     End Class
 End Namespace
@@ -97,9 +150,13 @@ Namespace Global.clsSIIRE
         End Structure
         Public mcnnMate As OracleConnection
         Public mobjcommDB As Global.clsCommDB.mclsCommDB
-        Public mudtSIIRE() As Data
+        Public mudtSIIRE(0) As Data
+        '仕入先：キー（会社・コード）も結果も mudtSIIRE(0)
         Public Function fnc仕入先_get() As Boolean
-            Throw New NotImplementedException()
+            Dim obj As Object = fncGetRow(mcnnMate, mudtSIIRE(0), "SELECT * FROM SIIRE WHERE KAISYA = :P0 AND CD = :P1", mudtSIIRE(0).mintKAISYA, mudtSIIRE(0).mintCD)
+            If obj Is Nothing Then Return False
+            mudtSIIRE(0) = obj
+            Return True
         End Function
     End Class
 End Namespace
@@ -115,9 +172,13 @@ Namespace Global.clsBUMON
         End Structure
         Public mcnnMate As OracleConnection
         Public mobjcommDB As Global.clsCommDB.mclsCommDB
-        Public mudtBUMON() As Data
+        Public mudtBUMON(0) As Data
+        '部門：キー（会社・コード）も結果も mudtBUMON(0)
         Public Function fnc部門_get() As Boolean
-            Throw New NotImplementedException()
+            Dim obj As Object = fncGetRow(mcnnMate, mudtBUMON(0), "SELECT * FROM BUMON WHERE KAISYA = :P0 AND CD = :P1", mudtBUMON(0).mintKAISYA, mudtBUMON(0).mintCD)
+            If obj Is Nothing Then Return False
+            mudtBUMON(0) = obj
+            Return True
         End Function
     End Class
 End Namespace
@@ -138,9 +199,21 @@ Namespace Global.clsSETMF
         Public mintKaisya As Integer
         Public mintTenpo As Integer
         Public mlngCd As Long
-        Public mudtSETMF() As Data
+        Public mudtSETMF(0) As Data
+        'セット mlngCd の構成品を mudtSETMF(1..件数) に。戻り値は件数（失敗は -1）
         Public Function fncGetAll() As Integer
-            Throw New NotImplementedException()
+            Try
+                Dim rdr As OracleDataReader = fncSelect(mcnnMate, "SELECT * FROM SETMF WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2 ORDER BY GYO", mintKaisya, mintTenpo, mlngCd)
+                Dim lst As New List(Of Data) From {New Data}
+                Do While rdr.Read()
+                    lst.Add(fncFill(New Data, rdr))
+                Loop
+                mudtSETMF = lst.ToArray()
+                Return lst.Count - 1
+            Catch ex As Exception
+                Console.Error.WriteLine(ex.Message)
+                Return -1
+            End Try
         End Function
     End Class
 End Namespace
@@ -163,11 +236,16 @@ Namespace Global.clsSYSTM
         End Structure
         Public mcnnMate As OracleConnection
         Public mobjcommDB As Global.clsCommDB.mclsCommDB
-        Public mudtSYSTM() As Data
+        Public mudtSYSTM(0) As Data
         Public Sub subシステム_Clear_All()
+            ReDim mudtSYSTM(0)
         End Sub
+        'システム：キー（会社）も結果も mudtSYSTM(0)
         Public Function fncシステム_get() As Boolean
-            Throw New NotImplementedException()
+            Dim obj As Object = fncGetRow(mcnnMate, mudtSYSTM(0), "SELECT * FROM SYSTM WHERE KAISYA = :P0", mudtSYSTM(0).mintKAISYA)
+            If obj Is Nothing Then Return False
+            mudtSYSTM(0) = obj
+            Return True
         End Function
     End Class
 End Namespace
@@ -190,16 +268,25 @@ Namespace Global.clsSNAME
         End Structure
         Public mcnnMate As OracleConnection
         Public mobjcommDB As Global.clsCommDB.mclsCommDB
-        Public mudtSNAME() As Data
+        Public mudtSNAME(0) As Data
         Public mintKaisya As Integer
         Public mintMain As Integer
         Public mlngSub As Long
         Public mstrSname_Name As String
+        'その他名の値：キー（会社・MAIN・SUB）は mudtSNAME(0)、VALUE1/VALUE2 も mudtSNAME(0)（無ければ 0）
         Public Function fncその他名_get() As Boolean
-            Throw New NotImplementedException()
+            mudtSNAME(0).mdecVALUE1 = 0
+            mudtSNAME(0).mdecVALUE2 = 0
+            Dim obj As Object = fncGetRow(mcnnMate, mudtSNAME(0), "SELECT VALUE1, VALUE2 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2",
+                                          mudtSNAME(0).mintKAISYA, mudtSNAME(0).mintMAIN, mudtSNAME(0).mlngSUB)
+            If obj Is Nothing Then Return False
+            mudtSNAME(0) = obj
+            Return True
         End Function
+        'その他名の名称：mintKaisya/mintMain/mlngSub → mstrSname_Name
         Public Function fncSname_Check() As Boolean
-            Throw New NotImplementedException()
+            mstrSname_Name = ""
+            Return fncGetRow(mcnnMate, Me, "SELECT NM AS Sname_Name FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", mintKaisya, mintMain, mlngSub) IsNot Nothing
         End Function
     End Class
 End Namespace
@@ -231,8 +318,11 @@ Namespace Global.clsTAGTR
         Public mintCM1 As Integer
         Public mintCM2 As Integer
         Public mdecTEIKA As Decimal
+        'スリップ行のタグ：ラベルNo・枚数・コメント・定価・発行日
         Public Function FncTAG_KOSU_Check() As Boolean
-            Throw New NotImplementedException()
+            Return fncGetRow(mcnnMate, Me, "SELECT LABELNO, KOSU, CM1, CM2, TEIKA, HDATE FROM TAGTR WHERE KAISYA = :P0 AND S_DATE = :P1 AND TENPO = :P2 AND DENPNO = :P3" &
+                             " AND KUBN = :P4 AND SIIRE = :P5 AND DENP = :P6 AND SEQ = :P7 AND GYO = :P8 AND MGYO = :P9",
+                             mintKAISYA, mintS_DATE, mintTENPO, mintDENPNO, mintKUBN, mintSIIRE, mintDENP, mintSEQ, mintGYO, mintMGYO) IsNot Nothing
         End Function
     End Class
 End Namespace

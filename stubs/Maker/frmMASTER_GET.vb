@@ -7,10 +7,15 @@ Imports System.Data
 Imports System.Data.OracleClient
 
 Namespace Global.frmMASTER_GET
+    ''' <summary>
+    ''' コードと名称の一覧から１件選ぶ。mintInMaster 3:店舗 5:部門 8:仕入先 9:メーカー 14:担当者
+    ''' 13:その他名（主キー mintInMasterSub の SUB 一覧）。Cond1/Cond2 はコードの範囲。
+    ''' </summary>
     Public Class mfrmMASTER_GET
         Inherits Form
         Public mcnnMate As OracleConnection
         Public mobjCmn As Global.clsCommDB.mclsCommDB
+        ' 画面表示順（0:コード順 それ以外:名称順）。fncInitDB が Version 2.0 以上のときに渡す
         Public intDispSort_03 As Integer
         Public intDispSort_07 As Integer
         Public intDispSort_06 As Integer
@@ -39,5 +44,138 @@ Namespace Global.frmMASTER_GET
         Public mblnOutFlag As Boolean
         Public mlngOutCD As Long
         Public mstrOutNM As String
+
+        Private mgrdList As New DataGridView
+        Private mpnlCond As New Panel
+        Private mlblCond(1) As Label
+        Private mtxtFrom(1) As TextBox
+        Private mtxtTo(1) As TextBox
+
+        Public Sub New()
+            Me.Text = "マスタ参照"
+            Me.Size = New Size(420, 475)
+            Me.StartPosition = FormStartPosition.CenterScreen
+            Me.MinimizeBox = False
+            Me.MaximizeBox = False
+
+            With mgrdList
+                .Dock = DockStyle.Fill
+                .ReadOnly = True
+                .AllowUserToAddRows = False
+                .AllowUserToDeleteRows = False
+                .RowHeadersVisible = False
+                .MultiSelect = False
+                .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            End With
+            AddHandler mgrdList.DoubleClick, AddressOf subOK
+            AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
+
+            ' 範囲条件（Cond1/Cond2）
+            mpnlCond.Dock = DockStyle.Top
+            mpnlCond.Height = 56
+            Dim btnFind As New Button With {.Text = "検索", .Location = New Point(320, 4), .Size = New Size(70, 23)}
+            AddHandler btnFind.Click, Sub() subListDisp()
+            mpnlCond.Controls.Add(btnFind)
+            For intI As Integer = 0 To 1
+                mlblCond(intI) = New Label With {.Location = New Point(8, 8 + intI * 26), .AutoSize = True}
+                mtxtFrom(intI) = New TextBox With {.Location = New Point(90, 4 + intI * 26), .Width = 90}
+                mtxtTo(intI) = New TextBox With {.Location = New Point(210, 4 + intI * 26), .Width = 90}
+                mpnlCond.Controls.AddRange(New Control() {mlblCond(intI), mtxtFrom(intI), mtxtTo(intI), _
+                    New Label With {.Text = "～", .Location = New Point(186, 8 + intI * 26), .AutoSize = True}})
+            Next
+
+            Dim pnlBtn As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
+            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(220, 6), .Size = New Size(80, 25)}
+            Dim btnCancel As New Button With {.Text = "キャンセル", .Location = New Point(310, 6), .Size = New Size(80, 25), _
+                                              .DialogResult = DialogResult.Cancel}
+            AddHandler btnOK.Click, AddressOf subOK
+            pnlBtn.Controls.AddRange(New Control() {btnOK, btnCancel})
+            Me.CancelButton = btnCancel
+
+            Me.Controls.Add(mgrdList)
+            Me.Controls.Add(mpnlCond)
+            Me.Controls.Add(pnlBtn)
+        End Sub
+
+        ''' <summary>条件を画面にセットし一覧を読んでから開く。</summary>
+        Public Shadows Function ShowDialog() As DialogResult
+            mblnOutFlag = False
+            mlngOutCD = 0
+            mstrOutNM = ""
+            mlblCond(0).Text = mstrInCond1_Name
+            mtxtFrom(0).Text = mlngInCond1_From.ToString
+            mtxtTo(0).Text = mlngInCond1_To.ToString
+            mlblCond(1).Text = mstrInCond2_Name
+            mtxtFrom(1).Text = mlngInCond2_From.ToString
+            mtxtTo(1).Text = mlngInCond2_To.ToString
+            mpnlCond.Visible = mblnInCond1_Flag
+            mpnlCond.Height = IIf(mblnInCond2_Flag, 56, 30)
+            subListDisp()
+            Return MyBase.ShowDialog()
+        End Function
+
+        Private Sub subListDisp()
+            Dim strTable As String
+            Dim strCD As String = "CD"
+            Dim intSort As Integer
+            Select Case mintInMaster
+                Case 3 : strTable = "TENPO" : intSort = intDispSort_03
+                Case 5 : strTable = "BUMON" : intSort = intDispSort_05
+                Case 8 : strTable = "SIIRE" : intSort = intDispSort_08
+                Case 9 : strTable = "MAKER" : intSort = intDispSort_09
+                Case 14 : strTable = "TANTO" : intSort = intDispSort_14
+                Case Else
+                    strTable = "SNAME" : strCD = "SUB"
+                    Select Case mintInMasterSub
+                        Case 3 : intSort = intDispSort_1303
+                        Case 6 : intSort = intDispSort_1306
+                        Case 8 : intSort = intDispSort_1308
+                    End Select
+            End Select
+
+            Dim strSQL As String = "select " & strCD & " as CD, NVL(NM, ' ') as NM from " & strTable _
+                                 & " where KAISYA = :KAISYA"
+            Dim cmd As New OracleCommand()
+            cmd.Connection = mcnnMate
+            cmd.Parameters.AddWithValue("KAISYA", mintInKaisya)
+            If strTable = "SNAME" Then
+                strSQL &= " and MAIN = :MAIN"
+                cmd.Parameters.AddWithValue("MAIN", mintInMasterSub)
+            End If
+            For intI As Integer = 0 To 1
+                If IIf(intI = 0, mblnInCond1_Flag, mblnInCond2_Flag) Then
+                    strSQL &= " and " & strCD & " between :FROM" & intI & " and :TO" & intI
+                    cmd.Parameters.AddWithValue("FROM" & intI, Val(mtxtFrom(intI).Text))
+                    cmd.Parameters.AddWithValue("TO" & intI, Val(mtxtTo(intI).Text))
+                End If
+            Next
+            cmd.CommandText = strSQL & IIf(intSort = 0, " order by CD", " order by NM, CD")
+
+            Dim dtb As New DataTable
+            dtb.Columns.Add("コード", GetType(Long))
+            dtb.Columns.Add("名称", GetType(String))
+            Dim rdr As OracleDataReader = cmd.ExecuteReader()
+            Do While rdr.Read()
+                dtb.Rows.Add(CLng(rdr("CD")), CStr(rdr("NM")))
+            Loop
+            rdr.Close()
+            mgrdList.DataSource = dtb
+        End Sub
+
+        Private Sub mgrdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+            If e.KeyCode = Keys.Enter Then
+                e.Handled = True
+                subOK(sender, e)
+            End If
+        End Sub
+
+        Private Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
+            If mgrdList.CurrentRow Is Nothing Then Exit Sub
+            mlngOutCD = CLng(mgrdList.CurrentRow.Cells(0).Value)
+            mstrOutNM = CStr(mgrdList.CurrentRow.Cells(1).Value)
+            mblnOutFlag = True
+            Me.DialogResult = DialogResult.OK
+        End Sub
     End Class
 End Namespace

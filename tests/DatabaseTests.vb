@@ -1,0 +1,132 @@
+Imports System.Data.OracleClient
+
+''' <summary>
+''' The database foundation through modMT0322's own functions: the Oracle stand-in (outer joins, ROWNUM, sequences),
+''' the common settings, the master classes read by fncInitDB and the set expansion.
+''' </summary>
+Public Class DatabaseTests
+    Public Sub New()
+        TestEnv.Start()
+    End Sub
+
+    Private Shared Function fncCheckDigitOK(lngJAN As Long) As Boolean
+        Dim str As String = lngJAN.ToString()
+        Dim intSum As Integer = 0
+        For i As Integer = 0 To 11
+            intSum += CInt(str(i).ToString()) * If(i Mod 2 = 0, 1, 3)
+        Next
+        Return str.Length = 13 AndAlso (10 - intSum Mod 10) Mod 10 = CInt(str(12).ToString())
+    End Function
+
+    <Fact>
+    Public Sub fncInitDBはシステムマスターとその他名の設定を読む()
+        Assert.Equal("サンプル商事", gstrCompany)
+        Assert.Equal(20250331, gintLockDate)
+        ' no subcode 179: both lock checks stay on
+        Assert.True(gblnEnableLockDate_SDate And gblnEnableLockDate_DDate)
+        TestEnv.Exec("INSERT INTO SNAME (KAISYA, MAIN, SUB, VALUE1, VALUE2) VALUES (1, 999, 179, 0, 1)")
+        TestEnv.Exec("INSERT INTO SNAME (KAISYA, MAIN, SUB, VALUE1) VALUES (1, 999, 301, -5)")
+        Assert.Equal("", fncInitDB())
+        Assert.False(gblnEnableLockDate_SDate)
+        Assert.True(gblnEnableLockDate_DDate)
+        Assert.Equal(0, gintCheck差額)
+        TestEnv.Exec("UPDATE SNAME SET VALUE1 = 500 WHERE MAIN = 999 AND SUB = 301")
+        Assert.Equal("", fncInitDB())
+        Assert.Equal(500, gintCheck差額)
+        ' a JAN head that is not two digits stops the start
+        TestEnv.Exec("UPDATE SNAME SET VALUE1 = 5 WHERE MAIN = 999 AND SUB = 48")
+        Assert.StartsWith("ＪＡＮコード作成パラメータ", fncInitDB())
+    End Sub
+    <Fact>
+    Public Sub 順序は最大値の次に1へ戻りResetLabelSEQ_999で1から始まる()
+        TestEnv.Exec("DROP SEQUENCE SIRTZSEQ_999")
+        TestEnv.Exec("CREATE SEQUENCE SIRTZSEQ_999 MINVALUE 1 MAXVALUE 999999 START WITH 999999 CYCLE")
+        gobjCommDB.pfcGetSirtzSEQ_999()
+        Assert.Equal(999999, gobjCommDB.mintSirtzSEQ_999)
+        gobjCommDB.pfcGetSirtzSEQ_999()
+        Assert.Equal(1, gobjCommDB.mintSirtzSEQ_999)
+        gobjCommDB.pfcGetLabelSEQ_999()
+        gobjCommDB.pfcGetLabelSEQ_999()
+        Assert.Equal(2, gobjCommDB.mintLabelSEQ_999)
+        Assert.True(ResetLabelSEQ_999())
+        gobjCommDB.pfcGetLabelSEQ_999()
+        Assert.Equal(1, gobjCommDB.mintLabelSEQ_999)
+    End Sub
+
+    <Fact>
+    Public Sub fncGetNewJANは商品にない13桁のJANを作る()
+        ' head 21 (SNAME 999/48); sequence 1 gives 2100000000012, which SYOHN already holds (another store)
+        TestEnv.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD) VALUES (1, 9, 2100000000012)")
+        Assert.Equal(1, CheckJanExist(2100000000012))
+        Assert.Equal(0, CheckJanExist(2100000000029))
+        Assert.Equal(2100000000029, fncGetNewJAN())
+        ' type 1: head + supplier 005 + month 07 + 40 + sequence 00003
+        gintJan1Type = 1
+        gobjSITZ.mudtKey.intSIIRE = 5
+        gobjSITZ.mudtKey.intDDATE = 20260715
+        Dim lngJAN As Long = fncGetNewJAN()
+        Assert.StartsWith("210054700003", lngJAN.ToString())
+        Assert.True(fncCheckDigitOK(lngJAN))
+    End Sub
+
+    <Fact>
+    Public Sub fncGetSameDataJANは四つの単価が全て合う商品だけを返す()
+        Dim udtM As New clsSITZ.ClsSITZ.Data_M With {.intMAKER = 1, .strHINBAN = "CS-100", .intBUMON = 10, .strCOLONAME = "ホワイト",
+            .strSIZENAME = "Ｍ", .decUKIN = 3900, .decDKIN = 1500, .decUKINS = 4290, .decDKINS = 1650}
+        Assert.Equal(4901234567894, fncGetSameDataJAN(udtM, 1))
+        udtM.decDKINS = 1651
+        Assert.Equal(0L, fncGetSameDataJAN(udtM, 1))
+    End Sub
+
+    <Fact>
+    Public Sub セット商品は構成品に展開され構成品が無ければ止まる()
+        Const SET_JAN As Long = 2100000000999
+        Assert.Equal("セットマスターにバラ商品の登録がありません。", fncCheck_Bara(1, SET_JAN))
+        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN) VALUES (1, 1, 2100000000999, 1, 4901234567894, 2, 1500)")
+        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN) VALUES (1, 1, 2100000000999, 2, 4901234567900, 1, 2500)")
+        Assert.Equal("", fncCheck_Bara(1, SET_JAN))
+        Dim udtSet As New clsSITZ.ClsSITZ.Data_M With {.intLine = 1, .lngJAN = SET_JAN, .decKOSU = 3}
+        Dim lstBara As New List(Of clsSITZ.ClsSITZ.Data_M)
+        Assert.Equal(2, fncAdd仕入バラ(udtSet, lstBara, 1))
+        Assert.Equal(6D, lstBara(0).decKOSU)
+        Assert.Equal(9000D, lstBara(0).decDKEI)
+        Assert.Equal(4901234567900, lstBara(1).lngJAN)
+        Assert.Equal(3D, lstBara(1).decKOSU)
+        ' a component missing from SYOHN
+        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU) VALUES (1, 1, 2100000000999, 3, 4999999999993, 1)")
+        Assert.Equal("商品マスターに該当バラ商品の登録がありません。", fncCheck_Bara(1, SET_JAN))
+        Assert.Equal(-1, fncAdd仕入バラ(udtSet, New List(Of clsSITZ.ClsSITZ.Data_M), 1))
+    End Sub
+
+    <Fact>
+    Public Sub 終了時の担当者と担当レベルは次の開始で読まれ設定が読めなければ開始しない()
+        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(strIni)
+        Try
+            gobjCommDB.Xml初期設定.Xml担当者 = "7"
+            gobjCommDB.Xml初期設定.Xml担当Level = "3"
+            gobjCommDB.psb共通終了()
+            gobjCommDB.mcnnMate.Close()
+            gobjCommDB = New clsCommDB.mclsCommDB
+            Assert.True(fncStartMain())
+            Assert.Equal(7L, glngIni担当者)
+            Assert.Equal(3, gintIni担当Level)
+            IO.File.WriteAllText(strIni, "<broken")
+            subCloseDialogsSoon()
+            Assert.False(fncStartMain())
+        Finally
+            IO.File.WriteAllBytes(strIni, bytIni)
+        End Try
+    End Sub
+
+    ' closes fncStartMain's message box
+    Private Shared Sub subCloseDialogsSoon()
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                     frm.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+End Class

@@ -1,0 +1,137 @@
+Option Strict Off
+Option Explicit On
+Imports System.Reflection
+
+''' <summary>
+''' 仕入伝票の登録・読込・変更・削除と発注明細の更新を、frmMT0322 の読込（fncGet_1仕入伝票 / fncGet_1発注伝票）と
+''' F12 の fnc実行処理（fncMake仕入Data と gobjSITZ の呼出し）で確かめる。メッセージボックスはタイマーが閉じて残す。
+''' </summary>
+Public Class SlipTests
+    Implements IDisposable
+
+    Private mfrm As frmMT0322
+    Private mlstMsg As New List(Of String)
+    Private WithEvents mtmrMsg As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        TestEnv.Start()
+        mfrm = New frmMT0322
+        mfrm.Show()
+        Application.DoEvents()
+        gblnIni実行chk = False
+        gblnUpdateHedda = True
+        mtmrMsg.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrMsg.Stop()
+        mfrm.Dispose()
+    End Sub
+
+    Private Sub mtmrMsg_Tick(sender As Object, e As EventArgs) Handles mtmrMsg.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
+            If frm.GetType.Name = "MessageBoxForm" Then
+                mlstMsg.Add(CStr(frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                frm.Close()
+            End If
+        Next
+    End Sub
+
+    Private Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
+        Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
+    End Function
+
+    '見出し（店舗・仕入先・担当 1、区分 1）
+    Private Sub subHead(intDenp As Integer, Optional intSDate As Integer = 20260110)
+        With mfrm
+            .cboKUBUN.SelectedIndex = 0
+            .txtTenpo.Text = "1" : .txtSiire.Text = "1" : .txtTanto.Text = "1"
+            .txtSDate.Text = Format(intSDate, "0000/00/00") : .txtDDate.Text = "2026/01/09" : .txtDenp.Text = intDenp.ToString
+        End With
+    End Sub
+
+    '新規伝票：個数ごとに seed の商品 1 行（下代 1500）、intDelete 行目は取消
+    Private Sub subNew(intDenp As Integer, intDelete As Integer, ParamArray decKOSU() As Decimal)
+        genmMode = 処理Mode.新規
+        subHead(intDenp)
+        ReDim gudtMeisai(decKOSU.Length + 5) : ReDim gudtIniValue(decKOSU.Length + 5)
+        For i As Integer = 1 To decKOSU.Length
+            With gudtMeisai(i)
+                .intLine = i : .lngJAN = 4901234567894 : .intMAKER = 1 : .intBUMON = 10 : .strNAME = "コットンシャツ"
+                .decKOSU = decKOSU(i - 1) : .decDKIN = 1500 : .decDKINN = 1500 : .decDKEI = 1500 * .decKOSU : .decDKEIN = .decDKEI
+                .intchkDelete = If(i = intDelete, 1, 0)
+            End With
+        Next
+        mfrm.mrsMEISAI.MaxMRows = decKOSU.Length + 1
+        Assert.True(fncCall("fnc実行処理", 処理Mode.新規), String.Join("/", mlstMsg))
+    End Sub
+
+    '伝票番号で読んで画面へ（変更・削除）
+    Private Sub subLoad(enmMode As 処理Mode, intDenp As Integer)
+        genmMode = enmMode
+        subHead(intDenp)
+        Assert.True(fncCall("fncGet_1仕入伝票", True), String.Join("/", mlstMsg))
+        fncCall("sub表示_1仕入伝票")
+    End Sub
+
+    Private Function fncRun(enmMode As 処理Mode) As Boolean
+        Return fncCall("fnc実行処理", enmMode)
+    End Function
+
+    <Fact>
+    Public Sub 登録した伝票は取消行を除いて読めて変更はその場で置き換わる()
+        subNew(101, 2, 2, 5, 4)
+        subLoad(処理Mode.変更, 101)
+        Dim intSEQ As Integer = gobjSITZ.mudtKey.intSEQ
+        Assert.Equal(2, gobjSITZ.mintM_Raed_Max)
+        Assert.Equal({2D, 4D}, {gobjSITZ.mudtM(1).decKOSU, gobjSITZ.mudtM(2).decKOSU})
+        Assert.Equal({1, 2}, {gobjSITZ.mudtM(1).intGYO, gobjSITZ.mudtM(2).intGYO})
+        Assert.Equal(4901234567894, gobjSITZ.mudtM(2).lngJAN)
+        Assert.Equal(6D, gobjSITZ.mudtT.decTKOSU)
+        Assert.Equal(9000D, gobjSITZ.mudtT.decTDKEIN)
+
+        gudtMeisai(1).decKOSU = 5 : gudtMeisai(1).decDKEI = 7500 : gudtMeisai(1).decDKEIN = 7500
+        Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
+        subLoad(処理Mode.変更, 101)
+        Assert.Equal(intSEQ, gobjSITZ.mudtKey.intSEQ)
+        Assert.Equal(5D, gobjSITZ.mudtM(1).decKOSU)
+        Assert.Equal(9D, gobjSITZ.mudtT.decTKOSU)
+        Assert.Equal(13500D, gobjSITZ.mudtT.decTDKEIN)
+    End Sub
+
+    <Fact>
+    Public Sub 見出しキーの変更は新しいSEQへ移し削除した伝票は数えない()
+        subNew(201, 0, 3)
+        subLoad(処理Mode.変更, 201)
+        Dim intOldSEQ As Integer = gobjSITZ.mudtKey.intSEQ
+        mfrm.txtDenp.Text = "202"
+        Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
+        Assert.Equal(0, fncCall("fncGetDenpCount", True))
+        subLoad(処理Mode.削除, 202)
+        Assert.NotEqual(intOldSEQ, gobjSITZ.mudtKey.intSEQ)
+        Assert.Equal(3D, gobjSITZ.mudtM(1).decKOSU)
+
+        Assert.True(fncRun(処理Mode.削除), String.Join("/", mlstMsg))
+        Assert.Equal(0, fncCall("fncGetDenpCount", True))
+    End Sub
+
+    <Fact>
+    Public Sub 発注明細は仕入数が発注数に届くと完了し伝票の削除で戻る()
+        TestEnv.Exec("INSERT INTO HACYT (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, TANTO) VALUES (1, 20260105, 1, 1, 1, 77, 1)")
+        TestEnv.Exec("INSERT INTO HACYM (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS)" &
+                     " VALUES (1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 5, 1500, 1650, 3900, 4290)")
+        genmMode = 処理Mode.新規
+        subHead(301)
+        mfrm.txtH_Denp.Text = "77"
+        Assert.True(fncCall("fncGet_1発注伝票", 0), String.Join("/", mlstMsg))
+        fncCall("subDisp_1発注伝票")
+        subHead(301)
+        Assert.True(fncRun(処理Mode.新規), String.Join("/", mlstMsg))
+        Const C_HACYM As String = "SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = 77 AND GYO = 1"
+        Assert.Equal("5/20260110", CStr(TestEnv.Scalar(C_HACYM)))
+
+        subLoad(処理Mode.削除, 301)
+        Assert.True(fncRun(処理Mode.削除), String.Join("/", mlstMsg))
+        Assert.Equal("0/0", CStr(TestEnv.Scalar(C_HACYM)))
+    End Sub
+End Class
