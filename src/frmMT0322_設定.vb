@@ -63,9 +63,9 @@ Public Class frmMT0322_設定
                 .intTabStop = fncCheck_CInt("" & objCell(4).Value)
                 .intFocus = fncCheck_CInt("" & objCell(5).Value)
                 'Xmlの1行はカンマ区切りのため、文字項目のカンマは全角に置換
-                .strNewSet = Replace(("" & objCell(6).Value).Trim, ",", "、")
-                .strMemo1 = Replace(("" & objCell(7).Value).Trim, ",", "、")
-                .strMemo2 = Replace(("" & objCell(8).Value).TrimEnd, ",", "、")
+                .strNewSet = ("" & objCell(6).Value).Trim.Replace(",", "、")
+                .strMemo1 = ("" & objCell(7).Value).Trim.Replace(",", "、")
+                .strMemo2 = ("" & objCell(8).Value).TrimEnd.Replace(",", "、")
             End With
         Next
         Me.DialogResult = DialogResult.Yes

@@ -38,6 +38,25 @@ Public Class DatabaseTests
         Assert.StartsWith("ＪＡＮコード作成パラメータ", fncInitDB())
     End Sub
     <Fact>
+    Public Sub 印刷SQLはマスターの無い明細を空の名前で残し区分の違う伝票を混ぜない()
+        Const KEY As String = "1, 20260701, 1, {0}, 1, 5, 20260701, 100"
+        Const COLS As String = "KAISYA, S_DATE, TENPO, KUBN, SIIRE, SEQ, DDATE, DENP"
+        For intKUBN As Integer = 1 To 2
+            TestEnv.Exec("INSERT INTO SITZT (" & COLS & ", DENPR, TNMTNO) VALUES (" & String.Format(KEY, intKUBN) & ", 1, 1)")
+        Next
+        ' line 1: product, department and staff missing; line 2: all three there; a line of the kind-2 slip
+        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 1) & ", 1, 4999999999993, 99, 99)")
+        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 1) & ", 2, 4901234567894, 10, 1)")
+        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 2) & ", 1, 4901234567894, 10, 1)")
+        Dim dtb As New DataTable
+        dtb.Load(New OracleCommand(fncMakePrintSQL(1), gobjCommDB.mcnnMate).ExecuteReader())
+        Assert.Equal({1, 1, 2}, dtb.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("KUBN"))).ToArray())
+        Assert.Equal({" ", " ", " "}, {dtb.Rows(0)("JAN_NM"), dtb.Rows(0)("BUMON_NM"), dtb.Rows(0)("TANTO_NM")})
+        Assert.Equal({"コットンシャツ", "婦人服", "山田　太郎", "本店", "東京衣料"},
+                     {dtb.Rows(1)("JAN_NM"), dtb.Rows(1)("BUMON_NM"), dtb.Rows(1)("TANTO_NM"), dtb.Rows(1)("TENPO_NM"), dtb.Rows(1)("SIIRE_NM")})
+    End Sub
+
+    <Fact>
     Public Sub 順序は最大値の次に1へ戻りResetLabelSEQ_999で1から始まる()
         TestEnv.Exec("DROP SEQUENCE SIRTZSEQ_999")
         TestEnv.Exec("CREATE SEQUENCE SIRTZSEQ_999 MINVALUE 1 MAXVALUE 999999 START WITH 999999 CYCLE")

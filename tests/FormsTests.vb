@@ -27,7 +27,7 @@ Public Class FormsTests
         Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
     End Function
 
-    '型 T のダイアログが開いたら subAnswer で答える。5秒で開かなければ、開いている他の画面を閉じる（止まらないため）
+    '型 T のダイアログが開いたら subAnswer で答える（答えに失敗したら閉じる）。5秒で開かなければ、開いている他の画面を閉じる
     Private Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
         Dim tmr As New Timer With {.Interval = 50}
         Dim dtmEnd As Date = Now.AddSeconds(5)
@@ -35,7 +35,11 @@ Public Class FormsTests
                                  For Each frm As Form In Application.OpenForms
                                      If TypeOf frm Is T AndAlso frm.Visible Then
                                          tmr.Stop()
-                                         subAnswer(CType(frm, T))
+                                         Try
+                                             subAnswer(CType(frm, T))
+                                         Catch
+                                             frm.Close()
+                                         End Try
                                          Exit Sub
                                      End If
                                  Next
@@ -50,7 +54,7 @@ Public Class FormsTests
 
     <Fact>
     Public Sub コメントボタンで選んだコメントが明細に入る()
-        mfrm.mrsMEISAI.ActiveMRowIndex = 0
+        mfrm.mrsMEISAI.MaxMRows = 1
         mfrm.mrsMEISAI.ActiveCellKey = "CM"
         subAnswer(Of frmCM)(Sub(frm)
                                 frm.txtCM1.Text = "5"
@@ -58,6 +62,38 @@ Public Class FormsTests
                             End Sub)
         fncCall("mrsSITZM_CellNotify", mfrm.mrsMEISAI, New MCellNotifyEventArgs With {.Name = CellNotifyEvents.ButtonClick})
         Assert.Equal(5, gudtMeisai(1).intCM1)
+    End Sub
+
+    <Fact>
+    Public Sub ラベル一覧で選んだレイアウト番号がTAGに入る()
+        mfrm.mrsMEISAI.MaxMRows = 1
+        mfrm.mrsMEISAI.ActiveCellKey = "TAG"
+        subAnswer(Of frmLabelList)(Sub(frm)
+                                       Dim lst As ListBox = frm.Controls.OfType(Of ListBox).First
+                                       lst.SelectedIndex = lst.FindString("  3")
+                                       frm.AcceptButton.PerformClick()
+                                   End Sub)
+        Assert.Equal(3, fncCall("fncShowMaster", False))
+        Assert.Equal("3", mfrm.mrsMEISAI.Item(0, "TAG").Text)
+    End Sub
+
+    <Fact>
+    Public Sub 同一品番一覧で選んだ商品が明細に入る()
+        TestEnv.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, NM, MAKER, BUMON, SIIRE, TEIKA, DKIN, UKIN, HINBAN, COLOR, SSIZE) " &
+                     "VALUES (1, 1, 4901234567917, 'コットンシャツ', 1, 10, 1, 3900, 1800, 3900, 'CS-100', 'ブラック', 'Ｌ')")
+        mfrm.txtTenpo.Text = "1"
+        mfrm.txtSiire.Text = "1"
+        mfrm.mrsMEISAI.MaxMRows = 1
+        gudtMeisai(1).intMAKER = 1
+        mfrm.mrsMEISAI.ActiveCellKey = "HINBAN"
+        mfrm.mrsMEISAI.ActiveCell.Text = "CS-100"
+        subAnswer(Of frmJanList)(Sub(frm)
+                                     Dim lvw As ListView = frm.Controls.OfType(Of ListView).First
+                                     lvw.Items(1).Selected = True       '原単価順の2件目
+                                     frm.AcceptButton.PerformClick()
+                                 End Sub)
+        fncCall("fncShowMaster", False)
+        Assert.Equal(4901234567917, gudtMeisai(1).lngJAN)
     End Sub
 
 End Class

@@ -106,6 +106,7 @@ Public Class SlipTests
         Dim intOldSEQ As Integer = gobjSITZ.mudtKey.intSEQ
         mfrm.txtDenp.Text = "202"
         Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
+        subHead(201)
         Assert.Equal(0, fncCall("fncGetDenpCount", True))
         subLoad(処理Mode.削除, 202)
         Assert.NotEqual(intOldSEQ, gobjSITZ.mudtKey.intSEQ)

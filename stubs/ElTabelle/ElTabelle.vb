@@ -450,8 +450,8 @@ Namespace Global.GrapeCity.Win.ElTabelle
                         mdtmClick = If(blnDouble, Date.MinValue, Now)
                         mintClickRow = r
                         mintClickCell = k
+                        If Not ContainsFocus Then mtxtEdit.Focus() '先にグリッドへ入る (EnterEdit は今のセル)
                         If subMoveTo(r, k, MoveStatus.JumpMove) Then
-                            mtxtEdit.Focus()
                             If e.Button = MouseButtons.Left AndAlso e.Clicks = 1 AndAlso fncOnGrid(e) Then subNotify()
                         End If
                     End If

@@ -92,7 +92,7 @@ Namespace Global.clsHACY
                         mudtKey.intTENPO = CInt(rdr("TENPO"))
                         mudtKey.intSIIRE = CInt(rdr("SIIRE"))
                     End If
-                    lst.Add(fncRead(rdr, New Data_M, fncAllFields(GetType(Data_M))))
+                    lst.Add(fncRead(Of Data_M)(rdr, fncAllFields(GetType(Data_M))))
                 Loop
                 rdr.Close()
                 mudtM = lst.ToArray()

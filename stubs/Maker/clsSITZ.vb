@@ -287,7 +287,7 @@ Namespace Global.clsSITZ
             Try
                 Dim rdr As OracleDataReader = fncCmd(mcnnMate, Nothing, strSQL, fncKeyDic()).ExecuteReader()
                 Dim blnFound As Boolean = rdr.Read()
-                If blnFound Then mudtT = fncRead(rdr, New Data_T, fncAllFields(GetType(Data_T)))
+                If blnFound Then mudtT = fncRead(Of Data_T)(rdr, fncAllFields(GetType(Data_T)))
                 rdr.Close()
                 If Not blnFound Then Return False
 
@@ -295,7 +295,7 @@ Namespace Global.clsSITZ
                 Dim lst As New List(Of Data_M) From {New Data_M}
                 rdr = fncCmd(mcnnMate, Nothing, strSQL, fncKeyDic()).ExecuteReader()
                 Do While rdr.Read()
-                    lst.Add(fncRead(rdr, New Data_M, mstrM項目))
+                    lst.Add(fncRead(Of Data_M)(rdr, mstrM項目))
                 Loop
                 rdr.Close()
                 mudtM = lst.ToArray()
@@ -404,6 +404,7 @@ Namespace Global.clsSITZ
                 ' 印刷するタグ
                 If udtM.intTAG_Flag = 2 Then
                     dic = fncKeyDic()
+                    dic.Remove("DDATE")
                     dic("DENPNO") = 36 : dic("KUBN") = 1 : dic("GYO") = intGYO : dic("MGYO") = 0 : dic("JAN") = udtM.lngJAN
                     dic("LABELNO") = udtM.intLABELNO : dic("KOSU") = udtM.decTAGKOSU : dic("CM1") = udtM.intCM1
                     dic("CM2") = udtM.intCM2 : dic("TEIKA") = udtM.decTAGTEIKA : dic("HDATE") = 0
@@ -463,14 +464,15 @@ Namespace Global.clsSITZ
             Return dic
         End Function
 
-        ' 読んだ行の列を構造体の項目へ (objUdt は箱に入った構造体、それを返す)
-        Friend Function fncRead(ByVal rdr As OracleDataReader, ByVal objUdt As Object, ByVal strFields() As String) As Object
+        ' 読んだ行の列を構造体 T の項目へ (ValueType の箱の中を書き換える)
+        Friend Function fncRead(Of T As Structure)(ByVal rdr As OracleDataReader, ByVal strFields() As String) As T
+            Dim objUdt As ValueType = New T
             For Each strField As String In strFields
-                Dim fi As Reflection.FieldInfo = objUdt.GetType().GetField(strField)
+                Dim fi As Reflection.FieldInfo = GetType(T).GetField(strField)
                 Dim obj As Object = rdr(fnc列名(strField))
                 If Not IsDBNull(obj) Then fi.SetValue(objUdt, Convert.ChangeType(obj, fi.FieldType))
             Next
-            Return objUdt
+            Return DirectCast(objUdt, T)
         End Function
 
         ' バインド付きのコマンド

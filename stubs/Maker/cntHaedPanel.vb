@@ -27,11 +27,11 @@ Namespace Global.cntHaedPanel
             mlblName(1).SetBounds(8, 10, 240, 20)
             mlblName(2).SetBounds(764, 10, 240, 20)
             mlblName(2).TextAlign = ContentAlignment.MiddleRight
-            '見出し・値の組（店舗 3-4、端末 5-6、担当者 7-8-9）
-            Dim intX() As Integer = {0, 0, 0, 8, 88, 200, 280, 392, 472, 552}
-            Dim intW() As Integer = {0, 0, 0, 80, 100, 80, 100, 80, 72, 240}
+            '見出し・値の組（店舗 3-4、端末 5-6、担当者 7-8-9）　左下は画面側のプリンター表示
+            Dim intX() As Integer = {0, 0, 0, 272, 336, 400, 464, 520, 576, 644}
+            Dim intW() As Integer = {0, 0, 0, 64, 56, 64, 48, 56, 64, 220}
             For intI = 3 To 9
-                mlblName(intI).SetBounds(intX(intI), 64, intW(intI), 22)
+                mlblName(intI).SetBounds(intX(intI), 56, intW(intI), 22)
                 If intI = 4 OrElse intI = 6 OrElse intI >= 8 Then mlblName(intI).BorderStyle = BorderStyle.Fixed3D
             Next
             mcntHP_Init()

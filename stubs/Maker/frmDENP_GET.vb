@@ -51,6 +51,7 @@ Namespace Global.frmDENP_GET
                 .RowHeadersVisible = False
                 .MultiSelect = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
             End With
             AddHandler mgrdList.DoubleClick, AddressOf subOK
             AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown

@@ -43,6 +43,7 @@ Namespace Global.frmMT2_SYOHN_GET
                 .AllowUserToDeleteRows = False
                 .RowHeadersVisible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
             End With
             AddHandler mgrdList.DoubleClick, AddressOf subOK
             AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown

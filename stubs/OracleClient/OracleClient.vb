@@ -5,6 +5,7 @@ Option Strict Off
 Option Explicit On
 Imports System.Data
 Imports System.Data.Common
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OracleClient
@@ -41,9 +42,6 @@ Namespace Global.System.Data.OracleClient
             mtrnNow = New OracleTransaction(Me, mcnnLite.BeginTransaction())
             Return mtrnNow
         End Function
-        Public Function CreateCommand() As OracleCommand
-            Return New OracleCommand("", Me)
-        End Function
     End Class
 
     Public Class OracleTransaction
@@ -52,11 +50,6 @@ Namespace Global.System.Data.OracleClient
         Friend Sub New(ByVal cnn As OracleConnection, ByVal trn As SqliteTransaction)
             mcnn = cnn : mtrnLite = trn
         End Sub
-        Public ReadOnly Property Connection As OracleConnection
-            Get
-                Return mcnn
-            End Get
-        End Property
         Public Sub Commit()
             mtrnLite.Commit()
             subEnd()
@@ -99,6 +92,7 @@ Namespace Global.System.Data.OracleClient
             Dim cmd As New SqliteCommand(modOraSQL.fncTranslate(strSQL, Connection), Connection.mcnnLite)
             If Connection.mtrnNow IsNot Nothing Then cmd.Transaction = Connection.mtrnNow.mtrnLite
             For Each kv As KeyValuePair(Of String, Object) In Parameters.mdicParam
+                If Not Regex.IsMatch(cmd.CommandText, ":" & kv.Key & "\b", RegexOptions.IgnoreCase) Then Continue For
                 Dim objValue As Object = kv.Value
                 If TypeOf objValue Is Decimal Then objValue = CDbl(objValue)
                 If objValue Is Nothing Then objValue = DBNull.Value
@@ -120,7 +114,7 @@ Namespace Global.System.Data.OracleClient
             If modOraSQL.fncSequenceDDL(CommandText, Connection) Then Return 0
             Using cmd As SqliteCommand = fncLiteCmd(CommandText)
                 Dim intRet As Integer = cmd.ExecuteNonQuery()
-                If Text.RegularExpressions.Regex.IsMatch(CommandText, "^\s*(CREATE|DROP|ALTER)\s", Text.RegularExpressions.RegexOptions.IgnoreCase) Then Return 0
+                If Regex.IsMatch(CommandText, "^\s*(CREATE|DROP|ALTER)\s", RegexOptions.IgnoreCase) Then Return 0
                 Return intRet
             End Using
         End Function

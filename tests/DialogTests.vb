@@ -1,0 +1,109 @@
+Option Strict Off
+Option Explicit On
+Imports System.Reflection
+
+''' <summary>
+''' 参照ダイアログ（frmMASTER_GET・frmDENP_GET・FrmPassWard）を frmMT0322 の呼出し側から開き、選んだ結果が画面に戻ること。
+''' ダイアログはテスト内のタイマーが Application.OpenForms から見つけて答える（5秒で見つからなければ閉じる）。
+''' </summary>
+Public Class DialogTests
+    Implements IDisposable
+
+    Private mfrm As frmMT0322
+
+    Public Sub New()
+        TestEnv.Start()
+        mfrm = New frmMT0322
+        mfrm.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mfrm.Dispose()
+    End Sub
+
+    Private Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
+        Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
+    End Function
+
+    '型 T のダイアログが開いたら subAnswer で答える。5秒で開かなければ、開いている他の画面を閉じる（止まらないため）
+    Private Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 50}
+        Dim dtmEnd As Date = Now.AddSeconds(5)
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms
+                                     If TypeOf frm Is T AndAlso frm.Visible Then
+                                         tmr.Stop()
+                                         subAnswer(CType(frm, T))
+                                         Exit Sub
+                                     End If
+                                 Next
+                                 If Now < dtmEnd Then Exit Sub
+                                 tmr.Stop()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                     If frm IsNot mfrm Then frm.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    'ダイアログ内のコントロール（パネルの中も）
+    Private Function fncFind(Of T As Control)(ctl As Control) As IEnumerable(Of T)
+        Return ctl.Controls.OfType(Of T).Concat(ctl.Controls.Cast(Of Control).SelectMany(Function(c) fncFind(Of T)(c)))
+    End Function
+
+    '一覧で列 intCol が objValue の行を選び OK を押す。一覧の列 intCol の値を返す
+    Private Function fncPick(frm As Form, intCol As Integer, objValue As Object) As List(Of String)
+        Dim grd As DataGridView = fncFind(Of DataGridView)(frm).First
+        Dim lstValue As List(Of String) = grd.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(intCol).Value)).ToList
+        grd.CurrentCell = grd.Rows(lstValue.IndexOf(CStr(objValue))).Cells(0)
+        fncFind(Of Button)(frm).First(Function(b) b.Text = "OK").PerformClick()
+        Return lstValue
+    End Function
+
+    <Fact>
+    Public Sub 店舗参照は範囲外のコードを出さず選んだ店舗を返す()
+        TestEnv.Exec("INSERT INTO TENPO (KAISYA, CD, NM) VALUES (1, 2, '駅前店')")
+        TestEnv.Exec("INSERT INTO TENPO (KAISYA, CD, NM) VALUES (1, 1000, '範囲外店')")
+        Dim lstCD As List(Of String) = Nothing
+        subAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm) lstCD = fncPick(frm, 0, 2))
+        Dim lngCD As Long = fncCall("fnc検索ByMasterGet", 3, mfrm.lblTenpoNM)
+        Assert.Equal({"1", "2"}, lstCD)
+        Assert.Equal(2L, lngCD)
+        Assert.Equal("駅前店", mfrm.lblTenpoNM.Text)
+    End Sub
+
+    <Fact>
+    Public Sub 変更モードのF11で選んだ伝票が表示される()
+        For Each strRow As String In {"5, 20250410, 20250409, 123, '選んだ伝票'", "6, 20250411, 20250411, 124, '別の伝票'"}
+            TestEnv.Exec("INSERT INTO SITZT (KAISYA, TENPO, KUBN, SIIRE, TANTO, SEQ, S_DATE, DDATE, DENP, MEMO) VALUES (1, 1, 1, 1, 1, " & strRow & ")")
+        Next
+        TestEnv.Exec("INSERT INTO SITZM (KAISYA, TENPO, KUBN, SIIRE, TANTO, SEQ, S_DATE, DDATE, DENP, GYO, JAN, KOSU, NAME) " _
+                   & "VALUES (1, 1, 1, 1, 1, 5, 20250410, 20250409, 123, 1, 4901234567894, 2, 'コットンシャツ')")
+        gintIni伝票変更Pass = 0
+        fncCall("CntFP_cntFkey_Down", 7)
+        mfrm.txtTenpo.Text = "1"
+        mfrm.txtSiire.Text = "1"
+        Dim lstDenp As List(Of String) = Nothing
+        subAnswer(Of frmDENP_GET.mFrmDENP_GET)(Sub(frm) lstDenp = fncPick(frm, 3, 123))
+        fncCall("CntFP_cntFkey_Down", 11)
+        Assert.Equal(2, lstDenp.Count)
+        Assert.Equal("123", mfrm.txtDenp.Text)
+        Assert.Equal("選んだ伝票", mfrm.txtBiko.Text.Trim)
+        Assert.Equal(5, gobjSITZ.mudtKey.intSEQ)
+        Assert.Equal(4901234567894L, gudtMeisai(1).lngJAN)
+    End Sub
+
+    <Fact>
+    Public Sub F7は誤ったパスワードでは変更モードにならない()
+        gintIni伝票変更Pass = 1
+        For Each strPass As String In {"999", gobjCommDB.Xml初期設定.XmlSuperPassWord}
+            subAnswer(Of FrmPassWard.frmPassW)(Sub(frm)
+                                                    fncFind(Of TextBox)(frm).First.Text = strPass
+                                                    frm.AcceptButton.PerformClick()
+                                                End Sub)
+            fncCall("CntFP_cntFkey_Down", 7)
+            Assert.Equal(If(strPass = "999", 処理Mode.新規, 処理Mode.変更), genmMode)
+        Next
+    End Sub
+End Class
