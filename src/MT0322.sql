@@ -264,7 +264,7 @@ CREATE TABLE SITZM (
   CONSTRAINT PK_SITZM PRIMARY KEY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, SEQ, DDATE, DENP, GYO, BGYO)
 );
 
--- purchase orders (KUBN 1): header; DELDATE 0 = live
+-- purchase orders (KUBN 1): header (DDATE = order slip date); DELDATE 0 = live
 CREATE TABLE HACYT (
   KAISYA         NUMBER(10)    DEFAULT 0,
   S_DATE         NUMBER(10)    DEFAULT 0,
@@ -272,6 +272,7 @@ CREATE TABLE HACYT (
   KUBN           NUMBER(10)    DEFAULT 0,
   SIIRE          NUMBER(10)    DEFAULT 0,
   DENP           NUMBER(10)    DEFAULT 0,
+  DDATE          NUMBER(10)    DEFAULT 0,
   TANTO          NUMBER(10)    DEFAULT 0,
   MEMO           VARCHAR2(60)  DEFAULT ' ',
   DELDATE        NUMBER(8)     DEFAULT 0,

@@ -131,15 +131,16 @@ Public Class DatabaseTests
             Assert.Equal(7L, glngIni担当者)
             Assert.Equal(3, gintIni担当Level)
             IO.File.WriteAllText(strIni, "<broken")
-            subCloseDialogsSoon()
-            Assert.False(fncStartMain())
+            Using tmr As Timer = fncCloseDialogsSoon()
+                Assert.False(fncStartMain())
+            End Using
         Finally
             IO.File.WriteAllBytes(strIni, bytIni)
         End Try
     End Sub
 
-    ' closes fncStartMain's message box
-    Private Shared Sub subCloseDialogsSoon()
+    ' closes fncStartMain's message box (the caller stops the timer)
+    Private Shared Function fncCloseDialogsSoon() As Timer
         Dim tmr As New Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
                                  For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
@@ -147,5 +148,6 @@ Public Class DatabaseTests
                                  Next
                              End Sub
         tmr.Start()
-    End Sub
+        Return tmr
+    End Function
 End Class

@@ -89,6 +89,10 @@ Public Class SlipTests
         Assert.Equal(4901234567894, gobjSITZ.mudtM(2).lngJAN)
         Assert.Equal(6D, gobjSITZ.mudtT.decTKOSU)
         Assert.Equal(9000D, gobjSITZ.mudtT.decTDKEIN)
+        ' the print SQL of the slip shown; a reused table is filled anew, not appended to
+        Dim dtb As New DataTable
+        gobjSITZ.FncSQL_DataTable_EXEC(fncMakeNowSQL(), dtb)
+        Assert.Equal(2, gobjSITZ.FncSQL_DataTable_EXEC(fncMakeNowSQL(), dtb))
 
         gudtMeisai(1).decKOSU = 5 : gudtMeisai(1).decDKEI = 7500 : gudtMeisai(1).decDKEIN = 7500
         Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))

@@ -55,7 +55,7 @@ Public Class ToolTests
             Dim tmr As New Timer With {.Interval = 50}
             AddHandler tmr.Tick, Sub()
                                      For Each f As Form In Application.OpenForms
-                                         If TypeOf f Is frmMT0322_設定 Then tmr.Stop() : f.DialogResult = DialogResult.Yes : Exit Sub
+                                         If TypeOf f Is frmMT0322_設定 AndAlso f.Visible Then tmr.Stop() : f.DialogResult = DialogResult.Yes : Exit Sub
                                      Next
                                  End Sub
             tmr.Start()
