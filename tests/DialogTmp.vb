@@ -32,7 +32,7 @@ Public Class DialogTmp
             Next
         End Sub
         tmr.Start()
-        mfrm.txtTenpo.Text = "1"
+        mfrm.txtTenpo.Text = "1" : mfrm.txtSiire.Text = "1"
         GetType(frmMT0322).GetMethod("CntFP_cntFkey_Down", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, {11})
         Console.WriteLine("HDENP=" & mfrm.txtH_Denp.Text & " rows=" & mfrm.mrsMEISAI.MaxMRows & " jan1=" & gudtMeisai(1).lngJAN)
         With gFrmSyohn_Get

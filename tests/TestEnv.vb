@@ -6,10 +6,15 @@ Imports System.Data.OracleClient
 Public Module TestEnv
     Public ReadOnly DbFile As String = IO.Path.Combine(Application.StartupPath, "MT0322_test.db")
 
-    ''' <summary>Deletes the test database and starts as Main does (fncStartMain, fncInitDB) on a new one.</summary>
+    ''' <summary>
+    ''' Deletes the test database and starts as Main does (fncStartMain, fncInitDB) on a new one. The common settings
+    ''' are first copied again from src/INI, because closing the main window writes them back.
+    ''' </summary>
     Public Sub Start()
         If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
         IO.File.Delete(DbFile)
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", "共通設定.xml"),
+                     IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml"), True)
         gobjCommDB = New clsCommDB.mclsCommDB
         Assert.True(fncStartMain())
         gobjCommDB.Xml初期設定.Xmlオラクル = "Data Source=" & DbFile

@@ -51,7 +51,7 @@ Namespace Global.frmDENP_GET
                 .RowHeadersVisible = False
                 .MultiSelect = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             End With
             AddHandler mgrdList.DoubleClick, AddressOf subOK
             AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
@@ -120,6 +120,7 @@ Namespace Global.frmDENP_GET
             Loop
             rdr.Close()
             mgrdList.DataSource = dtb
+            mgrdList.Columns(8).FillWeight = 200
         End Sub
 
         Private Function NVL(ByVal objValue As Object, ByVal objNull As Object) As Object

@@ -43,7 +43,7 @@ Namespace Global.frmMT2_SYOHN_GET
                 .AllowUserToDeleteRows = False
                 .RowHeadersVisible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             End With
             AddHandler mgrdList.DoubleClick, AddressOf subOK
             AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
@@ -106,6 +106,7 @@ Namespace Global.frmMT2_SYOHN_GET
             Loop
             rdr.Close()
             mgrdList.DataSource = dtb
+            mgrdList.Columns(2).FillWeight = 300
         End Sub
 
         Private Sub mgrdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
