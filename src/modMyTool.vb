@@ -23,7 +23,7 @@ Module modMyTool
     ''' <summary>fncCheck_CInt の Long 版</summary>
     Public Function fncCheck_CLng(ByVal strValue As String) As Long
         Dim decValue As Decimal
-        strValue = Replace(Replace("" & strValue, "/", ""), ",", "").Trim
+        strValue = ("" & strValue).Replace("/", "").Replace(",", "").Trim
         If Not Decimal.TryParse(strValue, decValue) Then Return 0
         If decValue > Long.MaxValue Or decValue < Long.MinValue Then Return 0
         Return CLng(decValue)

@@ -13,8 +13,10 @@ Public Module TestEnv
     Public Sub Start()
         If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
         IO.File.Delete(DbFile)
-        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", "共通設定.xml"),
-                     IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml"), True)
+        ' The tests run with the confirmation before F12 switched off.
+        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
+        IO.File.WriteAllText(strIni, IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", "共通設定.xml")) _
+                             .Replace("<Xml実行チェック>True<", "<Xml実行チェック>False<"))
         gobjCommDB = New clsCommDB.mclsCommDB
         Assert.True(fncStartMain())
         gobjCommDB.Xml初期設定.Xmlオラクル = "Data Source=" & DbFile
@@ -31,3 +33,80 @@ Public Module TestEnv
         Return New OracleCommand(strSQL, gobjCommDB.mcnnMate).ExecuteScalar()
     End Function
 End Module
+
+''' <summary>
+''' Base of the tests that work on the main window: a fresh database, frmMT0322 opened as the program opens it,
+''' every message box closed by a timer with the answer mdlgMsgAnswer and its text kept in mlstMsg (Mono's
+''' MessageBoxForm), and dialogs answered from inside the test (Answer) so that nothing can hang.
+''' </summary>
+Public MustInherit Class FormTest
+    Implements IDisposable
+
+    Protected mfrm As frmMT0322
+    Protected mlstMsg As New List(Of String)
+    Protected mdlgMsgAnswer As DialogResult = DialogResult.Cancel
+    Private WithEvents mtmrMsg As New Timer With {.Interval = 50}
+
+    Protected Sub New()
+        TestEnv.Start()
+        mfrm = New frmMT0322
+        mfrm.Show()
+        Application.DoEvents()
+        mtmrMsg.Start()
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        mtmrMsg.Stop()
+        NnsTextBox.NnsTextBox.NnsExitCheckSh = True
+        mfrm.Dispose()
+    End Sub
+
+    Private Sub mtmrMsg_Tick(sender As Object, e As EventArgs) Handles mtmrMsg.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
+            If frm.GetType.Name = "MessageBoxForm" Then
+                mlstMsg.Add(CStr(frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
+                frm.DialogResult = mdlgMsgAnswer
+                frm.Close()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Calls a private member of the main window.</summary>
+    Protected Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
+        Return GetType(frmMT0322).GetMethod(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mfrm, objArgs)
+    End Function
+
+    ''' <summary>A key pressed on the main window (its KeyPreview handler).</summary>
+    Protected Sub subKey(keyData As Keys)
+        fncCall("frmMT0322_KeyDown", mfrm, New KeyEventArgs(keyData))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' When a dialog of type T opens, subAnswer answers it (it is closed when that fails); when none opens within
+    ''' 5 seconds, every other window is closed.
+    ''' </summary>
+    Protected Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 50}
+        Dim dtmEnd As Date = Now.AddSeconds(5)
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms
+                                     If TypeOf frm Is T AndAlso frm.Visible Then
+                                         tmr.Stop()
+                                         Try
+                                             subAnswer(CType(frm, T))
+                                         Catch
+                                             frm.Close()
+                                         End Try
+                                         Exit Sub
+                                     End If
+                                 Next
+                                 If Now < dtmEnd Then Exit Sub
+                                 tmr.Stop()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                     If frm IsNot mfrm Then frm.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+End Class

@@ -106,6 +106,7 @@ Namespace Global.frmMT2_SYOHN_GET
             Loop
             rdr.Close()
             mgrdList.DataSource = dtb
+            mgrdList.Columns(0).FillWeight = 150
             mgrdList.Columns(2).FillWeight = 300
         End Sub
 
