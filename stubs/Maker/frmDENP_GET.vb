@@ -12,7 +12,7 @@ Namespace Global.frmDENP_GET
     ''' 条件の 0（伝票日付は 99999999）は指定なし。
     ''' </summary>
     Public Class mFrmDENP_GET
-        Inherits Form
+        Inherits frmListGet
         Public mcnnMate As OracleConnection
         Public gobjCommDB As Global.clsCommDB.mclsCommDB
         Public gintInMode As Integer
@@ -34,38 +34,8 @@ Namespace Global.frmDENP_GET
         Public gintOut伝票日付 As Integer
         Public gintOut連番 As Integer
 
-        Private mgrdList As New DataGridView
-
         Public Sub New()
-            Me.Text = "伝票検索"
-            Me.Size = New Size(720, 460)
-            Me.StartPosition = FormStartPosition.CenterScreen
-            Me.MinimizeBox = False
-            Me.MaximizeBox = False
-
-            With mgrdList
-                .Dock = DockStyle.Fill
-                .ReadOnly = True
-                .AllowUserToAddRows = False
-                .AllowUserToDeleteRows = False
-                .RowHeadersVisible = False
-                .MultiSelect = False
-                .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-            End With
-            AddHandler mgrdList.DoubleClick, AddressOf subOK
-            AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
-
-            Dim pnlBtn As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(520, 6), .Size = New Size(80, 25)}
-            Dim btnCancel As New Button With {.Text = "キャンセル", .Location = New Point(610, 6), .Size = New Size(80, 25), _
-                                              .DialogResult = DialogResult.Cancel}
-            AddHandler btnOK.Click, AddressOf subOK
-            pnlBtn.Controls.AddRange(New Control() {btnOK, btnCancel})
-            Me.CancelButton = btnCancel
-
-            Me.Controls.Add(mgrdList)
-            Me.Controls.Add(pnlBtn)
+            MyBase.New("伝票検索", 720, 460)
         End Sub
 
         ''' <summary>条件で一覧を読んでから開く。</summary>
@@ -128,14 +98,7 @@ Namespace Global.frmDENP_GET
             Return objValue
         End Function
 
-        Private Sub mgrdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-            If e.KeyCode = Keys.Enter Then
-                e.Handled = True
-                subOK(sender, e)
-            End If
-        End Sub
-
-        Private Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
+        Protected Overrides Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
             If mgrdList.CurrentRow Is Nothing Then Exit Sub
             With mgrdList.CurrentRow
                 gintOut区分 = .Cells(0).Value

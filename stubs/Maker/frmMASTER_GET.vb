@@ -12,7 +12,7 @@ Namespace Global.frmMASTER_GET
     ''' 13:その他名（主キー mintInMasterSub の SUB 一覧）。Cond1/Cond2 はコードの範囲。
     ''' </summary>
     Public Class mfrmMASTER_GET
-        Inherits Form
+        Inherits frmListGet
         Public mcnnMate As OracleConnection
         Public mobjCmn As Global.clsCommDB.mclsCommDB
         ' 画面表示順（0:コード順 それ以外:名称順）。fncInitDB が Version 2.0 以上のときに渡す
@@ -45,32 +45,13 @@ Namespace Global.frmMASTER_GET
         Public mlngOutCD As Long
         Public mstrOutNM As String
 
-        Private mgrdList As New DataGridView
         Private mpnlCond As New Panel
         Private mlblCond(1) As Label
         Private mtxtFrom(1) As TextBox
         Private mtxtTo(1) As TextBox
 
         Public Sub New()
-            Me.Text = "マスタ参照"
-            Me.Size = New Size(420, 475)
-            Me.StartPosition = FormStartPosition.CenterScreen
-            Me.MinimizeBox = False
-            Me.MaximizeBox = False
-
-            With mgrdList
-                .Dock = DockStyle.Fill
-                .ReadOnly = True
-                .AllowUserToAddRows = False
-                .AllowUserToDeleteRows = False
-                .RowHeadersVisible = False
-                .MultiSelect = False
-                .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-            End With
-            AddHandler mgrdList.DoubleClick, AddressOf subOK
-            AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
-
+            MyBase.New("マスタ参照", 420, 475)
             ' 範囲条件（Cond1/Cond2）
             mpnlCond.Dock = DockStyle.Top
             mpnlCond.Height = 56
@@ -85,17 +66,7 @@ Namespace Global.frmMASTER_GET
                     New Label With {.Text = "～", .Location = New Point(186, 8 + intI * 26), .AutoSize = True}})
             Next
 
-            Dim pnlBtn As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(220, 6), .Size = New Size(80, 25)}
-            Dim btnCancel As New Button With {.Text = "キャンセル", .Location = New Point(310, 6), .Size = New Size(80, 25), _
-                                              .DialogResult = DialogResult.Cancel}
-            AddHandler btnOK.Click, AddressOf subOK
-            pnlBtn.Controls.AddRange(New Control() {btnOK, btnCancel})
-            Me.CancelButton = btnCancel
-
-            Me.Controls.Add(mgrdList)
             Me.Controls.Add(mpnlCond)
-            Me.Controls.Add(pnlBtn)
         End Sub
 
         ''' <summary>条件を画面にセットし一覧を読んでから開く。</summary>
@@ -163,14 +134,7 @@ Namespace Global.frmMASTER_GET
             mgrdList.DataSource = dtb
         End Sub
 
-        Private Sub mgrdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-            If e.KeyCode = Keys.Enter Then
-                e.Handled = True
-                subOK(sender, e)
-            End If
-        End Sub
-
-        Private Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
+        Protected Overrides Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
             If mgrdList.CurrentRow Is Nothing Then Exit Sub
             mlngOutCD = CLng(mgrdList.CurrentRow.Cells(0).Value)
             mstrOutNM = CStr(mgrdList.CurrentRow.Cells(1).Value)

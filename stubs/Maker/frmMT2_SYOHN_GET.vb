@@ -12,7 +12,7 @@ Namespace Global.frmMT2_SYOHN_GET
     ''' mblnMultiSelect のときは選んだ全行を mlstOutCD に返す。
     ''' </summary>
     Public Class mFrmMT2_SYOHN_GET
-        Inherits Form
+        Inherits frmListGet
         Public mcnnMate As OracleConnection
         Public mobjCmn As Global.clsCommDB.mclsCommDB
         Public mintInKaisya As Integer
@@ -25,29 +25,11 @@ Namespace Global.frmMT2_SYOHN_GET
         Public mlstOutCD As List(Of Long)
         Public mlngOutCD As Long
 
-        Private mgrdList As New DataGridView
         Private mtxtHinban As New TextBox With {.Location = New Point(50, 6), .Width = 120}
         Private mtxtName As New TextBox With {.Location = New Point(220, 6), .Width = 160}
 
         Public Sub New()
-            Me.Text = "商品検索"
-            Me.Size = New Size(820, 500)
-            Me.StartPosition = FormStartPosition.CenterScreen
-            Me.MinimizeBox = False
-            Me.MaximizeBox = False
-
-            With mgrdList
-                .Dock = DockStyle.Fill
-                .ReadOnly = True
-                .AllowUserToAddRows = False
-                .AllowUserToDeleteRows = False
-                .RowHeadersVisible = False
-                .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-            End With
-            AddHandler mgrdList.DoubleClick, AddressOf subOK
-            AddHandler mgrdList.KeyDown, AddressOf mgrdList_KeyDown
-
+            MyBase.New("商品検索", 820, 500)
             Dim pnlCond As New Panel With {.Dock = DockStyle.Top, .Height = 32}
             Dim btnFind As New Button With {.Text = "検索", .Location = New Point(390, 5), .Size = New Size(70, 23)}
             AddHandler btnFind.Click, Sub() subListDisp()
@@ -56,17 +38,7 @@ Namespace Global.frmMT2_SYOHN_GET
                 New Label With {.Text = "名称", .Location = New Point(180, 10), .AutoSize = True}})
             Me.AcceptButton = btnFind
 
-            Dim pnlBtn As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(620, 6), .Size = New Size(80, 25)}
-            Dim btnCancel As New Button With {.Text = "キャンセル", .Location = New Point(710, 6), .Size = New Size(80, 25), _
-                                              .DialogResult = DialogResult.Cancel}
-            AddHandler btnOK.Click, AddressOf subOK
-            pnlBtn.Controls.AddRange(New Control() {btnOK, btnCancel})
-            Me.CancelButton = btnCancel
-
-            Me.Controls.Add(mgrdList)
             Me.Controls.Add(pnlCond)
-            Me.Controls.Add(pnlBtn)
         End Sub
 
         ''' <summary>前回の結果を消し、初期表示のときは一覧を読んでから開く。</summary>
@@ -110,14 +82,7 @@ Namespace Global.frmMT2_SYOHN_GET
             mgrdList.Columns(2).FillWeight = 300
         End Sub
 
-        Private Sub mgrdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-            If e.KeyCode = Keys.Enter Then
-                e.Handled = True
-                subOK(sender, e)
-            End If
-        End Sub
-
-        Private Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
+        Protected Overrides Sub subOK(ByVal sender As Object, ByVal e As EventArgs)
             mlstOutCD = New List(Of Long)
             If mblnMultiSelect Then
                 ' 画面の並び順で返す
