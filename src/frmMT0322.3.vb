@@ -308,7 +308,7 @@ Partial Public Class frmMT0322
             mblnFkeyUse(11) = True
             mblnFkeyUse(12) = False
             mblnFkeyUse(13) = True
-            mblnFkeyUse(17) = False
+            mblnFkeyUse(17) = True
             mblnFkeyUse(5) = False  '2013/12/12
 
             subFkey_Function()

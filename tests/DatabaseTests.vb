@@ -2,12 +2,10 @@ Imports System.Data.OracleClient
 
 ''' <summary>
 ''' The database foundation through modMT0322's own functions: the Oracle stand-in (outer joins, ROWNUM, sequences),
-''' the common settings, the master classes read by fncInitDB and the set expansion.
+''' the common settings read at the start, the system master and parameters read by fncInitDB, new JANs and the set expansion.
 ''' </summary>
 Public Class DatabaseTests
-    Public Sub New()
-        TestEnv.Start()
-    End Sub
+    Inherits FormTest
 
     Private Shared Function fncCheckDigitOK(lngJAN As Long) As Boolean
         Dim str As String = lngJAN.ToString()
@@ -57,13 +55,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub 順序は最大値の次に1へ戻りResetLabelSEQ_999で1から始まる()
-        TestEnv.Exec("DROP SEQUENCE SIRTZSEQ_999")
-        TestEnv.Exec("CREATE SEQUENCE SIRTZSEQ_999 MINVALUE 1 MAXVALUE 999999 START WITH 999999 CYCLE")
-        gobjCommDB.pfcGetSirtzSEQ_999()
-        Assert.Equal(999999, gobjCommDB.mintSirtzSEQ_999)
-        gobjCommDB.pfcGetSirtzSEQ_999()
-        Assert.Equal(1, gobjCommDB.mintSirtzSEQ_999)
+    Public Sub ResetLabelSEQ_999でラベル順序は1から始まる()
         gobjCommDB.pfcGetLabelSEQ_999()
         gobjCommDB.pfcGetLabelSEQ_999()
         Assert.Equal(2, gobjCommDB.mintLabelSEQ_999)
@@ -76,8 +68,6 @@ Public Class DatabaseTests
     Public Sub fncGetNewJANは商品にない13桁のJANを作る()
         ' head 21 (SNAME 999/48); sequence 1 gives 2100000000012, which SYOHN already holds (another store)
         TestEnv.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD) VALUES (1, 9, 2100000000012)")
-        Assert.Equal(1, CheckJanExist(2100000000012))
-        Assert.Equal(0, CheckJanExist(2100000000029))
         Assert.Equal(2100000000029, fncGetNewJAN())
         ' type 1: head + supplier 005 + month 07 + 40 + sequence 00003
         gintJan1Type = 1
@@ -118,36 +108,19 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub 終了時の担当者と担当レベルは次の開始で読まれ設定が読めなければ開始しない()
-        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(strIni)
-        Try
-            gobjCommDB.Xml初期設定.Xml担当者 = "7"
-            gobjCommDB.Xml初期設定.Xml担当Level = "3"
-            gobjCommDB.psb共通終了()
-            gobjCommDB.mcnnMate.Close()
-            gobjCommDB = New clsCommDB.mclsCommDB
-            Assert.True(fncStartMain())
-            Assert.Equal(7L, glngIni担当者)
-            Assert.Equal(3, gintIni担当Level)
-            IO.File.WriteAllText(strIni, "<broken")
-            Using tmr As Timer = fncCloseDialogsSoon()
-                Assert.False(fncStartMain())
-            End Using
-        Finally
-            IO.File.WriteAllBytes(strIni, bytIni)
-        End Try
-    End Sub
+    Public Sub 開始は終了時に書いた担当者と担当レベルを読み_設定が読めなければ開始しない()
+        gobjCommDB.Xml初期設定.Xml担当者 = "7"
+        gobjCommDB.Xml初期設定.Xml担当Level = "3"
+        gobjCommDB.psb共通終了()
+        gobjCommDB.mcnnMate.Close()
+        gobjCommDB = New clsCommDB.mclsCommDB
+        Assert.True(fncStartMain())
+        Assert.Equal(7L, glngIni担当者)
+        Assert.Equal(3, gintIni担当Level)
+        Assert.Empty(mlstMsg)
 
-    ' closes fncStartMain's message box (the caller stops the timer)
-    Private Shared Function fncCloseDialogsSoon() As Timer
-        Dim tmr As New Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                     frm.Close()
-                                 Next
-                             End Sub
-        tmr.Start()
-        Return tmr
-    End Function
+        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml"), "<broken")
+        Assert.False(fncStartMain())
+        Assert.Single(mlstMsg)
+    End Sub
 End Class

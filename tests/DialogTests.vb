@@ -1,51 +1,11 @@
 Option Strict Off
 Option Explicit On
-Imports System.Reflection
 
 ''' <summary>
 ''' 参照ダイアログ（frmMASTER_GET・frmDENP_GET・FrmPassWard）を frmMT0322 の呼出し側から開き、選んだ結果が画面に戻ること。
-''' ダイアログはテスト内のタイマーが Application.OpenForms から見つけて答える（5秒で見つからなければ閉じる）。
 ''' </summary>
 Public Class DialogTests
-    Implements IDisposable
-
-    Private mfrm As frmMT0322
-
-    Public Sub New()
-        TestEnv.Start()
-        mfrm = New frmMT0322
-        mfrm.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mfrm.Dispose()
-    End Sub
-
-    Private Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
-        Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
-    End Function
-
-    '型 T のダイアログが開いたら subAnswer で答える。5秒で開かなければ、開いている他の画面を閉じる（止まらないため）
-    Private Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        Dim dtmEnd As Date = Now.AddSeconds(5)
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms
-                                     If TypeOf frm Is T AndAlso frm.Visible Then
-                                         tmr.Stop()
-                                         subAnswer(CType(frm, T))
-                                         Exit Sub
-                                     End If
-                                 Next
-                                 If Now < dtmEnd Then Exit Sub
-                                 tmr.Stop()
-                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                     If frm IsNot mfrm Then frm.Close()
-                                 Next
-                             End Sub
-        tmr.Start()
-    End Sub
+    Inherits FormTest
 
     'ダイアログ内のコントロール（パネルの中も）
     Private Function fncFind(Of T As Control)(ctl As Control) As IEnumerable(Of T)

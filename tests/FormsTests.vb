@@ -1,61 +1,23 @@
 Option Strict Off
 Option Explicit On
-Imports System.Reflection
 Imports GrapeCity.Win.ElTabelle
 
 ''' <summary>
 ''' 明細から開くダイアログ（frmCM・frmLabelList・frmJanList）で選んだ値が、frmMT0322 の呼出し側を通って明細に入ること。
-''' ダイアログはテスト内のタイマーが Application.OpenForms から見つけて答える（5秒で見つからなければ閉じる）。
+''' F17 の設定画面（frmMT0322_設定）で登録した画面定義が Xml に保存され、読み直せること。
 ''' </summary>
 Public Class FormsTests
-    Implements IDisposable
+    Inherits FormTest
 
-    Private mfrm As frmMT0322
-
-    Public Sub New()
-        TestEnv.Start()
-        mfrm = New frmMT0322
-        mfrm.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mfrm.Dispose()
-    End Sub
-
-    Private Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
-        Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
-    End Function
-
-    '型 T のダイアログが開いたら subAnswer で答える（答えに失敗したら閉じる）。5秒で開かなければ、開いている他の画面を閉じる
-    Private Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        Dim dtmEnd As Date = Now.AddSeconds(5)
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms
-                                     If TypeOf frm Is T AndAlso frm.Visible Then
-                                         tmr.Stop()
-                                         Try
-                                             subAnswer(CType(frm, T))
-                                         Catch
-                                             frm.Close()
-                                         End Try
-                                         Exit Sub
-                                     End If
-                                 Next
-                                 If Now < dtmEnd Then Exit Sub
-                                 tmr.Stop()
-                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                     If frm IsNot mfrm Then frm.Close()
-                                 Next
-                             End Sub
-        tmr.Start()
+    '明細 1 行目のセル strKey へ
+    Private Sub subCell(strKey As String)
+        mfrm.mrsMEISAI.MaxMRows = 1
+        mfrm.mrsMEISAI.ActiveCellKey = strKey
     End Sub
 
     <Fact>
     Public Sub コメントボタンで選んだコメントが明細に入る()
-        mfrm.mrsMEISAI.MaxMRows = 1
-        mfrm.mrsMEISAI.ActiveCellKey = "CM"
+        subCell("CM")
         subAnswer(Of frmCM)(Sub(frm)
                                 frm.txtCM1.Text = "5"
                                 frm.AcceptButton.PerformClick()
@@ -66,8 +28,7 @@ Public Class FormsTests
 
     <Fact>
     Public Sub ラベル一覧で選んだレイアウト番号がTAGに入る()
-        mfrm.mrsMEISAI.MaxMRows = 1
-        mfrm.mrsMEISAI.ActiveCellKey = "TAG"
+        subCell("TAG")
         subAnswer(Of frmLabelList)(Sub(frm)
                                        Dim lst As ListBox = frm.Controls.OfType(Of ListBox).First
                                        lst.SelectedIndex = lst.FindString("  3")
@@ -83,9 +44,8 @@ Public Class FormsTests
                      "VALUES (1, 1, 4901234567917, 'コットンシャツ', 1, 10, 1, 3900, 1800, 3900, 'CS-100', 'ブラック', 'Ｌ')")
         mfrm.txtTenpo.Text = "1"
         mfrm.txtSiire.Text = "1"
-        mfrm.mrsMEISAI.MaxMRows = 1
+        subCell("HINBAN")
         gudtMeisai(1).intMAKER = 1
-        mfrm.mrsMEISAI.ActiveCellKey = "HINBAN"
         mfrm.mrsMEISAI.ActiveCell.Text = "CS-100"
         subAnswer(Of frmJanList)(Sub(frm)
                                      Dim lvw As ListView = frm.Controls.OfType(Of ListView).First
@@ -96,4 +56,21 @@ Public Class FormsTests
         Assert.Equal(4901234567917, gudtMeisai(1).lngJAN)
     End Sub
 
+    <Fact>
+    Public Sub F17で保存した画面定義を読み直す()
+        '備考を非表示（レベル 0）にして F17 の設定画面を登録で閉じる
+        gudt項目(KeyCtrl.備考).intLevel = 0
+        gudt項目(KeyCtrl.備考).strMemo1 = "メモ欄"
+        subAnswer(Of frmMT0322_設定)(Sub(frm) frm.DialogResult = DialogResult.Yes)
+        fncCall("CntFP_cntFkey_Down", 17)
+        Assert.False(mfrm.txtBiko.Visible)
+
+        '書き換えた項目管理表をファイルから戻す
+        gudt項目(KeyCtrl.備考).intLevel = 1
+        gudt項目(KeyCtrl.備考).strMemo1 = ""
+        fncCall("subXml_画面定義_Read")
+        Assert.Equal(0, gudt項目(KeyCtrl.備考).intLevel)
+        Assert.Equal("メモ欄", gudt項目(KeyCtrl.備考).strMemo1)
+        Assert.Equal("仕入 入力", gudt項目(0).strName)
+    End Sub
 End Class

@@ -1,52 +1,23 @@
 Option Strict Off
 Option Explicit On
-Imports System.Reflection
 
 ''' <summary>
-''' 仕入伝票の登録・読込・変更・削除と発注明細の更新を、frmMT0322 の読込（fncGet_1仕入伝票 / fncGet_1発注伝票）と
-''' F12 の fnc実行処理（fncMake仕入Data と gobjSITZ の呼出し）で確かめる。メッセージボックスはタイマーが閉じて残す。
+''' 仕入伝票の取消行、変更（その場で・見出しキーを変えて）、削除で戻る発注明細を、frmMT0322 の読込（fncGet_1仕入伝票 / fncGet_1発注伝票）と
+''' F12 の fnc実行処理（fncMake仕入Data と gobjSITZ の呼出し）で確かめる。
 ''' </summary>
 Public Class SlipTests
-    Implements IDisposable
-
-    Private mfrm As frmMT0322
-    Private mlstMsg As New List(Of String)
-    Private WithEvents mtmrMsg As New Timer With {.Interval = 50}
+    Inherits FormTest
 
     Public Sub New()
-        TestEnv.Start()
-        mfrm = New frmMT0322
-        mfrm.Show()
-        Application.DoEvents()
-        gblnIni実行chk = False
         gblnUpdateHedda = True
-        mtmrMsg.Start()
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mtmrMsg.Stop()
-        mfrm.Dispose()
-    End Sub
-
-    Private Sub mtmrMsg_Tick(sender As Object, e As EventArgs) Handles mtmrMsg.Tick
-        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
-            If frm.GetType.Name = "MessageBoxForm" Then
-                mlstMsg.Add(CStr(frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                frm.Close()
-            End If
-        Next
-    End Sub
-
-    Private Function fncCall(strName As String, ParamArray objArgs() As Object) As Object
-        Return GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm, objArgs)
-    End Function
 
     '見出し（店舗・仕入先・担当 1、区分 1）
-    Private Sub subHead(intDenp As Integer, Optional intSDate As Integer = 20260110)
+    Private Sub subHead(intDenp As Integer)
         With mfrm
             .cboKUBUN.SelectedIndex = 0
             .txtTenpo.Text = "1" : .txtSiire.Text = "1" : .txtTanto.Text = "1"
-            .txtSDate.Text = Format(intSDate, "0000/00/00") : .txtDDate.Text = "2026/01/09" : .txtDenp.Text = intDenp.ToString
+            .txtSDate.Text = "2026/01/10" : .txtDDate.Text = "2026/01/09" : .txtDenp.Text = intDenp.ToString
         End With
     End Sub
 
@@ -79,10 +50,9 @@ Public Class SlipTests
     End Function
 
     <Fact>
-    Public Sub 登録した伝票は取消行を除いて読めて変更はその場で置き換わる()
+    Public Sub 登録した伝票は取消行を除いて読め印刷SQLもその行だけ()
         subNew(101, 2, 2, 5, 4)
         subLoad(処理Mode.変更, 101)
-        Dim intSEQ As Integer = gobjSITZ.mudtKey.intSEQ
         Assert.Equal(2, gobjSITZ.mintM_Raed_Max)
         Assert.Equal({2D, 4D}, {gobjSITZ.mudtM(1).decKOSU, gobjSITZ.mudtM(2).decKOSU})
         Assert.Equal({1, 2}, {gobjSITZ.mudtM(1).intGYO, gobjSITZ.mudtM(2).intGYO})
@@ -93,35 +63,31 @@ Public Class SlipTests
         Dim dtb As New DataTable
         gobjSITZ.FncSQL_DataTable_EXEC(fncMakeNowSQL(), dtb)
         Assert.Equal(2, gobjSITZ.FncSQL_DataTable_EXEC(fncMakeNowSQL(), dtb))
-
-        gudtMeisai(1).decKOSU = 5 : gudtMeisai(1).decDKEI = 7500 : gudtMeisai(1).decDKEIN = 7500
-        Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
-        subLoad(処理Mode.変更, 101)
-        Assert.Equal(intSEQ, gobjSITZ.mudtKey.intSEQ)
-        Assert.Equal(5D, gobjSITZ.mudtM(1).decKOSU)
-        Assert.Equal(9D, gobjSITZ.mudtT.decTKOSU)
-        Assert.Equal(13500D, gobjSITZ.mudtT.decTDKEIN)
     End Sub
 
     <Fact>
-    Public Sub 見出しキーの変更は新しいSEQへ移し削除した伝票は数えない()
+    Public Sub 変更は見出しキーが同じならその場で置き換え_変われば旧伝票を消して新しいSEQへ移す()
         subNew(201, 0, 3)
         subLoad(処理Mode.変更, 201)
         Dim intOldSEQ As Integer = gobjSITZ.mudtKey.intSEQ
+        gudtMeisai(1).decKOSU = 5 : gudtMeisai(1).decDKEI = 7500 : gudtMeisai(1).decDKEIN = 7500
+        Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
+        subLoad(処理Mode.変更, 201)
+        Assert.Equal(intOldSEQ, gobjSITZ.mudtKey.intSEQ)
+        Assert.Equal(5D, gobjSITZ.mudtT.decTKOSU)
+        Assert.Equal(7500D, gobjSITZ.mudtT.decTDKEIN)
+
         mfrm.txtDenp.Text = "202"
         Assert.True(fncRun(処理Mode.変更), String.Join("/", mlstMsg))
         subHead(201)
         Assert.Equal(0, fncCall("fncGetDenpCount", True))
-        subLoad(処理Mode.削除, 202)
+        subLoad(処理Mode.変更, 202)
         Assert.NotEqual(intOldSEQ, gobjSITZ.mudtKey.intSEQ)
-        Assert.Equal(3D, gobjSITZ.mudtM(1).decKOSU)
-
-        Assert.True(fncRun(処理Mode.削除), String.Join("/", mlstMsg))
-        Assert.Equal(0, fncCall("fncGetDenpCount", True))
+        Assert.Equal(5D, gobjSITZ.mudtM(1).decKOSU)
     End Sub
 
     <Fact>
-    Public Sub 発注明細は仕入数が発注数に届くと完了し伝票の削除で戻る()
+    Public Sub 発注から登録した伝票を削除すると発注明細の仕入数と完了日が戻る()
         TestEnv.Exec("INSERT INTO HACYT (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, TANTO) VALUES (1, 20260105, 1, 1, 1, 77, 1)")
         TestEnv.Exec("INSERT INTO HACYM (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS)" &
                      " VALUES (1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 5, 1500, 1650, 3900, 4290)")

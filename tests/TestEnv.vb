@@ -8,15 +8,17 @@ Public Module TestEnv
 
     ''' <summary>
     ''' Deletes the test database and starts as Main does (fncStartMain, fncInitDB) on a new one. The common settings
-    ''' are first copied again from src/INI, because closing the main window writes them back.
+    ''' and the screen definition are first copied again from src/INI, because closing the main window and F17 write them.
     ''' </summary>
     Public Sub Start()
         If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
         IO.File.Delete(DbFile)
-        ' The tests run with the confirmation before F12 switched off.
-        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
-        IO.File.WriteAllText(strIni, IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", "共通設定.xml")) _
-                             .Replace("<Xml実行チェック>True<", "<Xml実行チェック>False<"))
+        For Each strName As String In {"共通設定.xml", "MT0322_仕入入力.xml"}
+            ' The tests run with the confirmation before F12 switched off.
+            IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "INI", strName),
+                                 IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", strName)) _
+                                 .Replace("<Xml実行チェック>True<", "<Xml実行チェック>False<"))
+        Next
         gobjCommDB = New clsCommDB.mclsCommDB
         Assert.True(fncStartMain())
         gobjCommDB.Xml初期設定.Xmlオラクル = "Data Source=" & DbFile
@@ -37,7 +39,8 @@ End Module
 ''' <summary>
 ''' Base of the tests that work on the main window: a fresh database, frmMT0322 opened as the program opens it,
 ''' every message box closed by a timer with the answer mdlgMsgAnswer and its text kept in mlstMsg (Mono's
-''' MessageBoxForm), and dialogs answered from inside the test (Answer) so that nothing can hang.
+''' MessageBoxForm), dialogs answered from inside the test (subAnswer) and any other dialog closed after 10 seconds,
+''' so that nothing can hang.
 ''' </summary>
 Public MustInherit Class FormTest
     Implements IDisposable
@@ -46,6 +49,7 @@ Public MustInherit Class FormTest
     Protected mlstMsg As New List(Of String)
     Protected mdlgMsgAnswer As DialogResult = DialogResult.Cancel
     Private WithEvents mtmrMsg As New Timer With {.Interval = 50}
+    Private mdicDialog As New Dictionary(Of Form, Date)
 
     Protected Sub New()
         TestEnv.Start()
@@ -67,6 +71,10 @@ Public MustInherit Class FormTest
                 mlstMsg.Add(CStr(frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
                 frm.DialogResult = mdlgMsgAnswer
                 frm.Close()
+            ElseIf frm IsNot mfrm AndAlso frm.Modal Then
+                ' a dialog that nobody answers is closed after 10 seconds, so that the test fails instead of hanging
+                If Not mdicDialog.ContainsKey(frm) Then mdicDialog(frm) = Now
+                If Now > mdicDialog(frm).AddSeconds(10) Then frm.Close()
             End If
         Next
     End Sub
@@ -79,6 +87,18 @@ Public MustInherit Class FormTest
     ''' <summary>A key pressed on the main window (its KeyPreview handler).</summary>
     Protected Sub subKey(keyData As Keys)
         fncCall("frmMT0322_KeyDown", mfrm, New KeyEventArgs(keyData))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Text typed into the grid's input TextBox (Nothing leaves it) and a key sent to it as WM_KEYDOWN: the form's
+    ''' KeyPreview, then the grid's KeyDown and its move.
+    ''' </summary>
+    Protected Sub subGridKey(strText As String, key As Keys)
+        Dim txt As TextBox = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First
+        If strText IsNot Nothing Then txt.Text = strText
+        GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(txt, {Message.Create(txt.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
         Application.DoEvents()
     End Sub
 

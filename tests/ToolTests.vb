@@ -1,9 +1,8 @@
 Option Strict Off
 Option Explicit On
-Imports System.Reflection
 
 ''' <summary>
-''' modMyTool・modMT0322MF_Get の関数と、F17 で保存した画面定義 Xml の読み直し。
+''' modMyTool・modMT0322MF_Get の関数。
 ''' </summary>
 Public Class ToolTests
 
@@ -38,45 +37,5 @@ Public Class ToolTests
         subMF_Index_Get_Tenpo(Nothing)
         Assert.Equal("本店", fncGetNM_MyTable(gdtbTENPO, 1))
         Assert.Equal("未登録", fncGetNM_MyTable(gdtbTENPO, 99998))
-    End Sub
-
-    <Fact>
-    Public Sub F17で保存した画面定義を読み直す()
-        Dim strFile As String = IO.Path.Combine(Application.StartupPath, "INI", "MT0322_仕入入力.xml")
-        Dim strSave As String = IO.File.ReadAllText(strFile)
-        TestEnv.Start()
-        Dim frm As New frmMT0322
-        Try
-            frm.Show()
-            Application.DoEvents()
-            '備考を非表示（レベル 0）にして F17 の設定画面を登録で閉じる
-            gudt項目(KeyCtrl.備考).intLevel = 0
-            gudt項目(KeyCtrl.備考).strMemo1 = "メモ欄"
-            Dim tmr As New Timer With {.Interval = 50}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms
-                                         If TypeOf f Is frmMT0322_設定 AndAlso f.Visible Then tmr.Stop() : f.DialogResult = DialogResult.Yes : Exit Sub
-                                     Next
-                                 End Sub
-            tmr.Start()
-            subCall(frm, "CntFP_cntFkey_Down", 17)
-            tmr.Stop()
-            Assert.False(frm.txtBiko.Visible)
-
-            '書き換えた項目管理表をファイルから戻す
-            gudt項目(KeyCtrl.備考).intLevel = 1
-            gudt項目(KeyCtrl.備考).strMemo1 = ""
-            subCall(frm, "subXml_画面定義_Read")
-            Assert.Equal(0, gudt項目(KeyCtrl.備考).intLevel)
-            Assert.Equal("メモ欄", gudt項目(KeyCtrl.備考).strMemo1)
-            Assert.Equal("仕入 入力", gudt項目(0).strName)
-        Finally
-            frm.Dispose()
-            IO.File.WriteAllText(strFile, strSave)
-        End Try
-    End Sub
-
-    Private Sub subCall(frm As frmMT0322, strName As String, ParamArray objArgs() As Object)
-        GetType(frmMT0322).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, objArgs)
     End Sub
 End Class

@@ -1,0 +1,139 @@
+Option Strict Off
+Option Explicit On
+Imports System.Reflection
+
+''' <summary>
+''' 起動・新規伝票・発注からの新規伝票・中止と終了（DESIGN.md の仕事 1・2・3・11）を、店員の操作どおり画面から通す。
+''' 見出しは入力してキーを押し、明細はグリッドの入力 TextBox へキーを送り、ファンクションキーは CntFP から押す。
+''' </summary>
+Public Class JobEntryTests
+    Inherits FormTest
+
+    'コントロールに文字を入れキーを押す（KeyPreview → フォームの KeyDown → コントロールの KeyDown）
+    Private Sub subType(ctl As Control, strText As String, Optional key As Keys = Keys.Enter)
+        If ctl Is mfrm.mrsMEISAI Then ctl = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First Else ctl.Focus()
+        Application.DoEvents()
+        If strText IsNot Nothing Then ctl.Text = strText
+        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(ctl, {Message.Create(ctl.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+        Application.DoEvents()
+    End Sub
+
+    '見出し：仕入先 1、伝票番号は空白で Enter（自動採番）→ 明細へ
+    Private Sub subHead()
+        subType(mfrm.txtSiire, "1")
+        subType(mfrm.txtDenp, "")
+        Assert.Same(mfrm.mrsMEISAI, mfrm.ActiveControl)
+    End Sub
+
+    Private Sub subF(intKey As Integer)
+        mfrm.CntFP.cntFkey_Down_Chk(intKey)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub 起動すると見出しとファンクションキーが出て_未登録の担当者は参照で選び直す()
+        Dim strHead() As String = mfrm.CntHP.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray
+        Assert.Equal({"仕入 入力", gstrName, "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
+        Assert.Equal("MT0322仕入入力", mfrm.Text)
+        Assert.Equal("F1" & vbCrLf & "終了", mfrm.CntFP.Controls.OfType(Of Button).First.Text)
+        Assert.Equal({True, False}, {mfrm.CntFP.mcntFPintF_FUNC(1), mfrm.CntFP.mcntFPintF_FUNC(12)})
+
+        '設定の担当者 99 は未登録：担当者参照で 1 を選ぶ
+        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
+        IO.File.WriteAllText(strIni, IO.File.ReadAllText(strIni).Replace("<Xml担当者>1<", "<Xml担当者>99<"))
+        subAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm)
+                                                    Dim grd As DataGridView = frm.Controls.OfType(Of DataGridView).First
+                                                    grd.CurrentCell = grd.Rows(0).Cells(0)
+                                                    frm.Controls.OfType(Of Panel).First.Controls.OfType(Of Button).First.PerformClick()    'OK
+                                                End Sub)
+        Using frm As New frmMT0322
+            frm.Show()
+            Application.DoEvents()
+            Assert.Equal("1", frm.CntHP.mcntHP_NAME(8))
+            Assert.Equal("山田　太郎", frm.CntHP.mcntHP_NAME(9))
+        End Using
+        Assert.Empty(mlstMsg)
+    End Sub
+
+    <Fact>
+    Public Sub 新規伝票はJANの行と新しい商品の行を合計しF12で登録する()
+        subHead()
+        Dim lngDenp As Long = CLng(mfrm.txtDenp.Text)
+        Dim grd As Control = mfrm.mrsMEISAI
+        subType(grd, "4901234567894")
+        subType(grd, "2")                               '数量で次の "*" 行ができる
+        mfrm.mrsMEISAI.ActiveCellKey = "TAG"            'TAG をクリックして入力
+        subType(grd, "1")
+        mfrm.mrsMEISAI.ActiveMRowIndex = 1              '次の行の JAN をクリック
+        mfrm.mrsMEISAI.ActiveCellKey = "JAN"
+        'JAN なし・メーカー・品番・部門・商品名・カラー・サイズ・定価・数量・原単価・売単価・税込売単価・季節・TAG
+        For Each strValue As String In {"0", "1", "NP-1", "10", "新商品", "1", "2", "2000", "3", "800", "2000", Nothing, "1", "1"}
+            subType(grd, strValue)
+        Next
+        Assert.Equal("5", mfrm.lblTkosu.Text)
+        Assert.Equal("5,400", mfrm.lblTDkei.Text)
+        Assert.Empty(mlstMsg)
+
+        subF(12)
+        Assert.Empty(mlstMsg)
+        Assert.Equal(2L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = " & lngDenp))
+        Assert.Equal(5400D, CDec(TestEnv.Scalar("SELECT TDKEIN FROM SITZT WHERE DENP = " & lngDenp)))
+        Dim lngJAN As Long = CLng(TestEnv.Scalar("SELECT JAN FROM SITZM WHERE GYO = 2 AND DENP = " & lngDenp))
+        Assert.Equal("新商品", TestEnv.Scalar("SELECT NM FROM SYOHN WHERE CD = " & lngJAN))
+        Assert.Equal("", mfrm.txtDenp.Text)            '画面は次の伝票へ
+    End Sub
+
+    <Fact>
+    Public Sub 発注伝票番号で読んだ明細をF12で登録すると発注明細に仕入数と完了日が入る()
+        TestEnv.Exec("INSERT INTO HACYT (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, TANTO) VALUES (1, 20260105, 1, 1, 1, 77, 1)")
+        TestEnv.Exec("INSERT INTO HACYM (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS)" &
+                     " VALUES (1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 4, 1500, 1650, 3900, 4290)")
+        subType(mfrm.txtH_Denp, "77")
+        Assert.Equal(4D, gudtMeisai(1).decKOSU)
+        subHead()
+        subF(12)
+        Assert.Empty(mlstMsg)
+        Assert.Equal("4/" & Format(Today, "yyyyMMdd"), CStr(TestEnv.Scalar("SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = 77")))
+    End Sub
+
+    <Fact>
+    Public Sub F3は入力を中止して画面を戻し_F1は担当者を設定に書いて接続を閉じる()
+        subHead()
+        subType(mfrm.mrsMEISAI, "4901234567894")
+        Console.WriteLine("A " & Now.ToString("ss.fff"))
+        subF(3)
+        Console.WriteLine("B " & Now.ToString("ss.fff"))
+        Assert.Equal({"", "", "0"}, {mfrm.txtSiire.Text, mfrm.txtDenp.Text, CStr(mfrm.mrsMEISAI.MaxMRows)})
+        Assert.True(mfrm.txtSiire.Enabled)
+
+        glngIni担当者 = 7                                 '担当者変更（F13）の後
+        Console.WriteLine("C " & Now.ToString("ss.fff"))
+        subF(1)
+        Console.WriteLine("D " & Now.ToString("ss.fff"))
+        Assert.False(mfrm.Visible)
+        Assert.Contains("<Xml担当者>7<", IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")))
+        Assert.Equal(ConnectionState.Open, gobjCommDB.mcnnMate.State)     'Main が開いた接続はそのまま
+
+        '画面が自分で開いた接続は F1 で閉じる
+        gobjCommDB.mcnnMate.Close()
+        Console.WriteLine("D1 " & Now.ToString("ss.fff"))
+        gobjCommDB.mcnnMate.Open()
+        Console.WriteLine("D2 " & Now.ToString("ss.fff"))
+        TestEnv.Exec("UPDATE TANTO SET NM = NM")
+        Console.WriteLine("D3 " & Now.ToString("ss.fff"))
+        gobjCommDB.mcnnMate.Close()
+        Using frm As New frmMT0322
+            Console.WriteLine("D4 " & Now.ToString("ss.fff"))
+            frm.Show()
+            Console.WriteLine("D5 " & Now.ToString("ss.fff"))
+            Application.DoEvents()
+            Assert.Equal(ConnectionState.Open, gobjCommDB.mcnnMate.State)
+            Console.WriteLine("E " & Now.ToString("ss.fff"))
+            frm.CntFP.cntFkey_Down_Chk(1)
+            Console.WriteLine("F " & Now.ToString("ss.fff"))
+        End Using
+        Assert.Equal(ConnectionState.Closed, gobjCommDB.mcnnMate.State)
+        Assert.Empty(mlstMsg)
+    End Sub
+End Class
