@@ -4,7 +4,6 @@ Imports GrapeCity.Win.ElTabelle
 
 ''' <summary>
 ''' 明細から開くダイアログ（frmCM・frmLabelList・frmJanList）で選んだ値が、frmMT0322 の呼出し側を通って明細に入ること。
-''' F17 の設定画面（frmMT0322_設定）で登録した画面定義が Xml に保存され、読み直せること。
 ''' </summary>
 Public Class FormsTests
     Inherits FormTest
@@ -54,23 +53,5 @@ Public Class FormsTests
                                  End Sub)
         fncCall("fncShowMaster", False)
         Assert.Equal(4901234567917, gudtMeisai(1).lngJAN)
-    End Sub
-
-    <Fact>
-    Public Sub F17で保存した画面定義を読み直す()
-        '備考を非表示（レベル 0）にして F17 の設定画面を登録で閉じる
-        gudt項目(KeyCtrl.備考).intLevel = 0
-        gudt項目(KeyCtrl.備考).strMemo1 = "メモ欄"
-        subAnswer(Of frmMT0322_設定)(Sub(frm) frm.DialogResult = DialogResult.Yes)
-        fncCall("CntFP_cntFkey_Down", 17)
-        Assert.False(mfrm.txtBiko.Visible)
-
-        '書き換えた項目管理表をファイルから戻す
-        gudt項目(KeyCtrl.備考).intLevel = 1
-        gudt項目(KeyCtrl.備考).strMemo1 = ""
-        fncCall("subXml_画面定義_Read")
-        Assert.Equal(0, gudt項目(KeyCtrl.備考).intLevel)
-        Assert.Equal("メモ欄", gudt項目(KeyCtrl.備考).strMemo1)
-        Assert.Equal("仕入 入力", gudt項目(0).strName)
     End Sub
 End Class

@@ -9,15 +9,6 @@ Imports System.Reflection
 Public Class JobChangeTests
     Inherits FormTest
 
-    '明細グリッドの入力 TextBox に文字を入れてキーを押す
-    Private Sub subGridKey(strText As String, key As Keys)
-        Dim txt As TextBox = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First
-        txt.Text = strText
-        Dim msg As Message = Message.Create(txt.Handle, &H100, New IntPtr(key), IntPtr.Zero)
-        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(txt, New Object() {msg})
-        Application.DoEvents()
-    End Sub
-
     '仕入先 1・伝票番号 intDenp を入れて Enter
     Private Sub subEnterDenp(intDenp As Integer)
         mfrm.txtSiire.Text = "1"

@@ -4,30 +4,10 @@ Imports System.Reflection
 
 ''' <summary>
 ''' 仕事 8～10 を担当者の操作どおりに：F17 の画面設定（一覧の編集と登録）、F13（Shift+F1）の担当者変更、日付欄の Home キーのカレンダー。
-''' F17 の Xml 保存と読み直しは ToolTests、マスタ参照の範囲は DialogTests が見る。
+''' マスタ参照の範囲は DialogTests が見る。
 ''' </summary>
 Public Class JobSetupTests
     Inherits FormTest
-
-    '15秒経っても残っている画面は閉じる（ダイアログが二度開いても止まらないため）
-    Private WithEvents mtmrEnd As New Timer With {.Interval = 500}
-    Private mdtmEnd As Date = Now.AddSeconds(15)
-
-    Public Sub New()
-        mtmrEnd.Start()
-    End Sub
-
-    Public Overrides Sub Dispose()
-        mtmrEnd.Stop()
-        MyBase.Dispose()
-    End Sub
-
-    Private Sub mtmrEnd_Tick(sender As Object, e As EventArgs) Handles mtmrEnd.Tick
-        If Now < mdtmEnd Then Exit Sub
-        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray
-            If frm IsNot mfrm Then frm.Close()
-        Next
-    End Sub
 
     'Shift を押したままファンクションキー（F1～F12 → F13～F24）
     Private Sub subShiftKey(keyData As Keys)
@@ -43,22 +23,24 @@ Public Class JobSetupTests
     End Sub
 
     <Fact>
-    Public Sub F17の設定画面で備考のレベルを0にして登録すると備考が消える()
-        Dim strFile As String = IO.Path.Combine(Application.StartupPath, "INI", "MT0322_仕入入力.xml")
-        Dim strSave As String = IO.File.ReadAllText(strFile)
-        Try
-            Assert.True(mfrm.txtBiko.Visible)
-            subAnswer(Of frmMT0322_設定)(Sub(frm)
-                                           Dim dgv As DataGridView = frm.Controls.OfType(Of DataGridView).First
-                                           dgv.Rows(KeyCtrl.備考 - KeyCtrl.区分).Cells(1).Value = "0"
-                                           frm.Controls.OfType(Of Button).First(Function(b) b.Text = "登録").PerformClick()
-                                       End Sub)
-            subShiftKey(Keys.F5)
-            Assert.False(mfrm.txtBiko.Visible)
-            Assert.Empty(mlstMsg)
-        Finally
-            IO.File.WriteAllText(strFile, strSave)
-        End Try
+    Public Sub Shift_F5の設定画面で備考のレベルを0にして登録すると備考が消え画面定義に残る()
+        Assert.True(mfrm.txtBiko.Visible)
+        subAnswer(Of frmMT0322_設定)(Sub(frm)
+                                       Dim dgv As DataGridView = frm.Controls.OfType(Of DataGridView).First
+                                       dgv.Rows(KeyCtrl.備考 - KeyCtrl.区分).Cells(1).Value = "0"
+                                       dgv.Rows(KeyCtrl.備考 - KeyCtrl.区分).Cells(7).Value = "メモ欄"
+                                       frm.Controls.OfType(Of Button).First(Function(b) b.Text = "登録").PerformClick()
+                                   End Sub)
+        subShiftKey(Keys.F5)
+        Assert.False(mfrm.txtBiko.Visible)
+        Assert.Empty(mlstMsg)
+
+        '項目管理表を戻してから INI\MT0322_仕入入力.xml を読み直す
+        gudt項目(KeyCtrl.備考).intLevel = 1
+        gudt項目(KeyCtrl.備考).strMemo1 = ""
+        fncCall("subXml_画面定義_Read")
+        Assert.Equal(0, gudt項目(KeyCtrl.備考).intLevel)
+        Assert.Equal("メモ欄", gudt項目(KeyCtrl.備考).strMemo1)
     End Sub
 
     <Fact>
