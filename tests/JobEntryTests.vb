@@ -34,7 +34,7 @@ Public Class JobEntryTests
     <Fact>
     Public Sub 起動すると見出しとファンクションキーが出て_未登録の担当者は参照で選び直す()
         Dim strHead() As String = mfrm.CntHP.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray
-        Assert.Equal({"仕入 入力", gstrName, "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
+        Assert.Equal({"仕入 入力", "サンプル商事", "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
         Assert.Equal("MT0322仕入入力", mfrm.Text)
         Assert.Equal("F1" & vbCrLf & "終了", mfrm.CntFP.Controls.OfType(Of Button).First.Text)
         Assert.Equal({True, False}, {mfrm.CntFP.mcntFPintF_FUNC(1), mfrm.CntFP.mcntFPintF_FUNC(12)})
@@ -58,6 +58,7 @@ Public Class JobEntryTests
 
     <Fact>
     Public Sub 新規伝票はJANの行と新しい商品の行を合計しF12で登録する()
+        subType(mfrm.txtBiko, "初回入荷")
         subHead()
         Dim lngDenp As Long = CLng(mfrm.txtDenp.Text)
         Dim grd As Control = mfrm.mrsMEISAI
@@ -78,8 +79,9 @@ Public Class JobEntryTests
         subF(12)
         Assert.Empty(mlstMsg)
         Assert.Equal(2L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = " & lngDenp))
-        Assert.Equal(5400D, CDec(TestEnv.Scalar("SELECT TDKEIN FROM SITZT WHERE DENP = " & lngDenp)))
+        Assert.Equal("5400/初回入荷", TestEnv.Scalar("SELECT TDKEIN || '/' || TRIM(MEMO) FROM SITZT WHERE DENP = " & lngDenp))
         Dim lngJAN As Long = CLng(TestEnv.Scalar("SELECT JAN FROM SITZM WHERE GYO = 2 AND DENP = " & lngDenp))
+        Assert.StartsWith("21", lngJAN.ToString)        '自社 JAN で商品マスタに登録
         Assert.Equal("新商品", TestEnv.Scalar("SELECT NM FROM SYOHN WHERE CD = " & lngJAN))
         Assert.Equal("", mfrm.txtDenp.Text)            '画面は次の伝票へ
     End Sub
@@ -90,8 +92,8 @@ Public Class JobEntryTests
         TestEnv.Exec("INSERT INTO HACYM (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS)" &
                      " VALUES (1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 4, 1500, 1650, 3900, 4290)")
         subType(mfrm.txtH_Denp, "77")
-        Assert.Equal(4D, gudtMeisai(1).decKOSU)
-        subHead()
+        Assert.Equal({"4", "1", "東京衣料"}, {mfrm.lblTkosu.Text, mfrm.txtSiire.Text, mfrm.lblSiireNM.Text})
+        subType(mfrm.txtDenp, "")                       '伝票番号は空白で Enter（自動採番）
         subF(12)
         Assert.Empty(mlstMsg)
         Assert.Equal("4/" & Format(Today, "yyyyMMdd"), CStr(TestEnv.Scalar("SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = 77")))
@@ -101,37 +103,25 @@ Public Class JobEntryTests
     Public Sub F3は入力を中止して画面を戻し_F1は担当者を設定に書いて接続を閉じる()
         subHead()
         subType(mfrm.mrsMEISAI, "4901234567894")
-        Console.WriteLine("A " & Now.ToString("ss.fff"))
         subF(3)
-        Console.WriteLine("B " & Now.ToString("ss.fff"))
         Assert.Equal({"", "", "0"}, {mfrm.txtSiire.Text, mfrm.txtDenp.Text, CStr(mfrm.mrsMEISAI.MaxMRows)})
         Assert.True(mfrm.txtSiire.Enabled)
 
+        TestEnv.Exec("INSERT INTO TANTO (KAISYA, CD, NM, PASSWORD, TLEVEL) VALUES (1, 7, '鈴木', 0, 9)")
         glngIni担当者 = 7                                 '担当者変更（F13）の後
-        Console.WriteLine("C " & Now.ToString("ss.fff"))
         subF(1)
-        Console.WriteLine("D " & Now.ToString("ss.fff"))
         Assert.False(mfrm.Visible)
-        Assert.Contains("<Xml担当者>7<", IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")))
+        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
+        Assert.Contains("<Xml担当者>7<", IO.File.ReadAllText(strIni))
         Assert.Equal(ConnectionState.Open, gobjCommDB.mcnnMate.State)     'Main が開いた接続はそのまま
 
         '画面が自分で開いた接続は F1 で閉じる
         gobjCommDB.mcnnMate.Close()
-        Console.WriteLine("D1 " & Now.ToString("ss.fff"))
-        gobjCommDB.mcnnMate.Open()
-        Console.WriteLine("D2 " & Now.ToString("ss.fff"))
-        TestEnv.Exec("UPDATE TANTO SET NM = NM")
-        Console.WriteLine("D3 " & Now.ToString("ss.fff"))
-        gobjCommDB.mcnnMate.Close()
         Using frm As New frmMT0322
-            Console.WriteLine("D4 " & Now.ToString("ss.fff"))
             frm.Show()
-            Console.WriteLine("D5 " & Now.ToString("ss.fff"))
             Application.DoEvents()
             Assert.Equal(ConnectionState.Open, gobjCommDB.mcnnMate.State)
-            Console.WriteLine("E " & Now.ToString("ss.fff"))
             frm.CntFP.cntFkey_Down_Chk(1)
-            Console.WriteLine("F " & Now.ToString("ss.fff"))
         End Using
         Assert.Equal(ConnectionState.Closed, gobjCommDB.mcnnMate.State)
         Assert.Empty(mlstMsg)

@@ -14,14 +14,13 @@ Public Module TestEnv
         If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
         IO.File.Delete(DbFile)
         For Each strName As String In {"共通設定.xml", "MT0322_仕入入力.xml"}
-            ' The tests run with the confirmation before F12 switched off.
+            ' The tests run on their own database, with the confirmation before F12 switched off.
             IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "INI", strName),
                                  IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "..", "..", "..", "..", "src", "INI", strName)) _
-                                 .Replace("<Xml実行チェック>True<", "<Xml実行チェック>False<"))
+                                 .Replace("<Xml実行チェック>True<", "<Xml実行チェック>False<").Replace("MT0322.db", DbFile))
         Next
         gobjCommDB = New clsCommDB.mclsCommDB
         Assert.True(fncStartMain())
-        gobjCommDB.Xml初期設定.Xmlオラクル = "Data Source=" & DbFile
         Assert.Equal("", fncInitDB())
     End Sub
 
