@@ -23,6 +23,7 @@ Public Class frmLabelList
         Me.ClientSize = New Size(320, 330)
 
         lstLayOut.SetBounds(8, 8, 304, 272)
+        lstLayOut.Sorted = True                  'ファイル順は環境で変わるため名前順（番号順）に並べる
         btnOK.Text = "決定"
         btnOK.SetBounds(116, 290, 95, 32)
         btnCancel.Text = "キャンセル"
