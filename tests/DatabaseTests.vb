@@ -55,13 +55,16 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub ResetLabelSEQ_999でラベル順序は1から始まる()
+    Public Sub ResetLabelSEQ_999でラベル順序は1から始まり_最大値の次も1に戻る()
         gobjCommDB.pfcGetLabelSEQ_999()
         gobjCommDB.pfcGetLabelSEQ_999()
         Assert.Equal(2, gobjCommDB.mintLabelSEQ_999)
         Assert.True(ResetLabelSEQ_999())
         gobjCommDB.pfcGetLabelSEQ_999()
         Assert.Equal(1, gobjCommDB.mintLabelSEQ_999)
+        ' CYCLE, as ResetLabelSEQ_999 creates it: past MAXVALUE the sequence starts again at 1
+        Assert.Equal(0, oraWrite("CREATE SEQUENCE CYCLESEQ MINVALUE 1 MAXVALUE 2 CYCLE"))
+        Assert.Equal({1, 2, 1}, Enumerable.Range(0, 3).Select(Function(i) CInt(TestEnv.Scalar("SELECT CYCLESEQ.NEXTVAL FROM DUAL"))))
     End Sub
 
     <Fact>
