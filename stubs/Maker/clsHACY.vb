@@ -92,7 +92,7 @@ Namespace Global.clsHACY
                         mudtKey.intTENPO = CInt(rdr("TENPO"))
                         mudtKey.intSIIRE = CInt(rdr("SIIRE"))
                     End If
-                    lst.Add(fncRead(Of Data_M)(rdr, fncAllFields(GetType(Data_M))))
+                    lst.Add(fncFill(New Data_M, rdr))
                 Loop
                 rdr.Close()
                 mudtM = lst.ToArray()

@@ -7,8 +7,16 @@ Imports System.Data
 Imports System.Data.OracleClient
 Imports System.Text.RegularExpressions
 
-' マスター読込の共通部分
+' マスター・伝票の読込の共通部分
 Friend Module modMasterDB
+    ' intS_DATE → S_DATE、mdecTEIKA → TEIKA、strCOLONAME → COLOR、strSIZENAME → SSIZE
+    Friend Function fnc列名(ByVal strField As String) As String
+        Dim str列 As String = Regex.Replace(strField, "^m?(int|lng|dec|str)", "").ToUpper()
+        If str列 = "COLONAME" Then Return "COLOR"
+        If str列 = "SIZENAME" Then Return "SSIZE"
+        Return str列
+    End Function
+
     ' :P0, :P1 ... に objKeys を入れて SELECT する
     Friend Function fncSelect(ByVal cnn As OracleConnection, ByVal strSQL As String, ByVal ParamArray objKeys() As Object) As OracleDataReader
         Dim cmd As New OracleCommand(strSQL, cnn)
@@ -30,12 +38,12 @@ Friend Module modMasterDB
         End Try
     End Function
 
-    ' 列はフィールド名から接頭辞(mint, mlng, mdec, mstr)を除いた名前のものを入れる（mdecTEIKA ← TEIKA）
+    ' 列は fnc列名 の名前のものを入れる（mdecTEIKA ← TEIKA、strCOLONAME ← COLOR）
     Friend Function fncFill(ByVal objTarget As Object, ByVal rdr As OracleDataReader) As Object
         ' 構造体は ValueType で持って箱のまま書き換える（Object のままだと VB が写しを作る）
         Dim vt As ValueType = TryCast(objTarget, ValueType)
         For Each fld As Reflection.FieldInfo In objTarget.GetType().GetFields()
-            Dim strCol As String = Regex.Replace(fld.Name, "^m(int|lng|dec|str)", "")
+            Dim strCol As String = fnc列名(fld.Name)
             For i As Integer = 0 To rdr.FieldCount - 1
                 If String.Compare(rdr.GetName(i), strCol, True) <> 0 Then Continue For
                 Dim objValue As Object = If(fld.FieldType Is GetType(String), "", Activator.CreateInstance(fld.FieldType))

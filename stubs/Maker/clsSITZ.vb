@@ -287,7 +287,7 @@ Namespace Global.clsSITZ
             Try
                 Dim rdr As OracleDataReader = fncCmd(mcnnMate, Nothing, strSQL, fncKeyDic()).ExecuteReader()
                 Dim blnFound As Boolean = rdr.Read()
-                If blnFound Then mudtT = fncRead(Of Data_T)(rdr, fncAllFields(GetType(Data_T)))
+                If blnFound Then mudtT = fncFill(New Data_T, rdr)
                 rdr.Close()
                 If Not blnFound Then Return False
 
@@ -295,7 +295,7 @@ Namespace Global.clsSITZ
                 Dim lst As New List(Of Data_M) From {New Data_M}
                 rdr = fncCmd(mcnnMate, Nothing, strSQL, fncKeyDic()).ExecuteReader()
                 Do While rdr.Read()
-                    lst.Add(fncRead(Of Data_M)(rdr, mstrM項目))
+                    lst.Add(fncFill(New Data_M, rdr))
                 Loop
                 rdr.Close()
                 mudtM = lst.ToArray()
@@ -443,14 +443,6 @@ Namespace Global.clsSITZ
 
     ''' <summary>ClsSITZ と ClsHACY 共通の SQL 下請け (列名は項目名から型の接頭辞を除いたもの)</summary>
     Friend Module modSITZ共通
-        ' intS_DATE → S_DATE、strCOLONAME → COLOR、strSIZENAME → SSIZE
-        Friend Function fnc列名(ByVal strField As String) As String
-            Dim str列 As String = strField.Substring(3).ToUpper()
-            If str列 = "COLONAME" Then Return "COLOR"
-            If str列 = "SIZENAME" Then Return "SSIZE"
-            Return str列
-        End Function
-
         Friend Function fncAllFields(ByVal typ As Type) As String()
             Return typ.GetFields().Select(Function(f) f.Name).ToArray()
         End Function
@@ -462,17 +454,6 @@ Namespace Global.clsSITZ
                 dic(fnc列名(strField)) = If(obj, "")
             Next
             Return dic
-        End Function
-
-        ' 読んだ行の列を構造体 T の項目へ (ValueType の箱の中を書き換える)
-        Friend Function fncRead(Of T As Structure)(ByVal rdr As OracleDataReader, ByVal strFields() As String) As T
-            Dim objUdt As ValueType = New T
-            For Each strField As String In strFields
-                Dim fi As Reflection.FieldInfo = GetType(T).GetField(strField)
-                Dim obj As Object = rdr(fnc列名(strField))
-                If Not IsDBNull(obj) Then fi.SetValue(objUdt, Convert.ChangeType(obj, fi.FieldType))
-            Next
-            Return DirectCast(objUdt, T)
         End Function
 
         ' バインド付きのコマンド
