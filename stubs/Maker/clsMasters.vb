@@ -26,14 +26,15 @@ Friend Module modMasterDB
         Return cmd.ExecuteReader()
     End Function
 
-    ' 1行目を objTarget（構造体は箱に入れて渡す）へ入れて返す。行が無いか失敗なら Nothing
-    Friend Function fncGetRow(ByVal cnn As OracleConnection, ByVal objTarget As Object, ByVal strSQL As String, ByVal ParamArray objKeys() As Object) As Object
+    ' 1行目を objTarget（構造体は箱に入れて渡す）へ入れて返す。行が無いか失敗（objDB のログへ）なら Nothing
+    Friend Function fncGetRow(ByVal cnn As OracleConnection, ByVal objDB As Global.clsCommDB.mclsCommDB, ByVal objTarget As Object,
+                              ByVal strSQL As String, ByVal ParamArray objKeys() As Object) As Object
         Try
             Dim rdr As OracleDataReader = fncSelect(cnn, strSQL, objKeys)
             If Not rdr.Read() Then Return Nothing
             Return fncFill(objTarget, rdr)
         Catch ex As Exception
-            Console.Error.WriteLine(ex.Message & " : " & strSQL)
+            objDB.psbログ出力ERR(objDB.mstrPGMID, strSQL, ex)
             Return Nothing
         End Try
     End Function
@@ -67,7 +68,7 @@ Namespace Global.clsTANTO
         Public mintLevel As Integer
         '担当者：名前・パスワード・レベル
         Public Function fncTANTO_Check() As Boolean
-            Return fncGetRow(mcnnMate, Me, "SELECT NM AS TANTO_Name, PASSWORD AS PassWord, TLEVEL AS Level FROM TANTO WHERE KAISYA = :P0 AND CD = :P1", mintKAISYA, mlngCD) IsNot Nothing
+            Return fncGetRow(mcnnMate, mobjcommDB, Me, "SELECT NM AS TANTO_Name, PASSWORD AS PassWord, TLEVEL AS Level FROM TANTO WHERE KAISYA = :P0 AND CD = :P1", mintKAISYA, mlngCD) IsNot Nothing
         End Function
     End Class
 End Namespace
@@ -129,7 +130,7 @@ Namespace Global.clsSYOHN
         '商品：キー（会社・店舗・コード）は mudtSYOHN(0)、結果も mudtSYOHN(0)
         Public Function fnc商品_get() As Boolean
             With mudtSYOHN(0)
-                Dim obj As Object = fncGetRow(mcnnMate, mudtSYOHN(0), "SELECT * FROM SYOHN WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2",
+                Dim obj As Object = fncGetRow(mcnnMate, mobjcommDB, mudtSYOHN(0), "SELECT * FROM SYOHN WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2",
                                               .mintKAISYA, If(mintSyohnTenpoLock = 1, 0, .mintTENPO), .mlngCD)
                 If obj Is Nothing Then Return False
                 mudtSYOHN(0) = obj
@@ -161,7 +162,7 @@ Namespace Global.clsSIIRE
         Public mudtSIIRE(0) As Data
         '仕入先：キー（会社・コード）も結果も mudtSIIRE(0)
         Public Function fnc仕入先_get() As Boolean
-            Dim obj As Object = fncGetRow(mcnnMate, mudtSIIRE(0), "SELECT * FROM SIIRE WHERE KAISYA = :P0 AND CD = :P1", mudtSIIRE(0).mintKAISYA, mudtSIIRE(0).mintCD)
+            Dim obj As Object = fncGetRow(mcnnMate, mobjcommDB, mudtSIIRE(0), "SELECT * FROM SIIRE WHERE KAISYA = :P0 AND CD = :P1", mudtSIIRE(0).mintKAISYA, mudtSIIRE(0).mintCD)
             If obj Is Nothing Then Return False
             mudtSIIRE(0) = obj
             Return True
@@ -183,7 +184,7 @@ Namespace Global.clsBUMON
         Public mudtBUMON(0) As Data
         '部門：キー（会社・コード）も結果も mudtBUMON(0)
         Public Function fnc部門_get() As Boolean
-            Dim obj As Object = fncGetRow(mcnnMate, mudtBUMON(0), "SELECT * FROM BUMON WHERE KAISYA = :P0 AND CD = :P1", mudtBUMON(0).mintKAISYA, mudtBUMON(0).mintCD)
+            Dim obj As Object = fncGetRow(mcnnMate, mobjcommDB, mudtBUMON(0), "SELECT * FROM BUMON WHERE KAISYA = :P0 AND CD = :P1", mudtBUMON(0).mintKAISYA, mudtBUMON(0).mintCD)
             If obj Is Nothing Then Return False
             mudtBUMON(0) = obj
             Return True
@@ -210,8 +211,9 @@ Namespace Global.clsSETMF
         Public mudtSETMF(0) As Data
         'セット mlngCd の構成品を mudtSETMF(1..件数) に。戻り値は件数（失敗は -1）
         Public Function fncGetAll() As Integer
+            Dim strSQL As String = "SELECT * FROM SETMF WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2 ORDER BY GYO"
             Try
-                Dim rdr As OracleDataReader = fncSelect(mcnnMate, "SELECT * FROM SETMF WHERE KAISYA = :P0 AND TENPO = :P1 AND CD = :P2 ORDER BY GYO", mintKaisya, mintTenpo, mlngCd)
+                Dim rdr As OracleDataReader = fncSelect(mcnnMate, strSQL, mintKaisya, mintTenpo, mlngCd)
                 Dim lst As New List(Of Data) From {New Data}
                 Do While rdr.Read()
                     lst.Add(fncFill(New Data, rdr))
@@ -219,7 +221,7 @@ Namespace Global.clsSETMF
                 mudtSETMF = lst.ToArray()
                 Return lst.Count - 1
             Catch ex As Exception
-                Console.Error.WriteLine(ex.Message)
+                mobjcommDB.psbログ出力ERR(mobjcommDB.mstrPGMID, strSQL, ex)
                 Return -1
             End Try
         End Function
@@ -250,7 +252,7 @@ Namespace Global.clsSYSTM
         End Sub
         'システム：キー（会社）も結果も mudtSYSTM(0)
         Public Function fncシステム_get() As Boolean
-            Dim obj As Object = fncGetRow(mcnnMate, mudtSYSTM(0), "SELECT * FROM SYSTM WHERE KAISYA = :P0", mudtSYSTM(0).mintKAISYA)
+            Dim obj As Object = fncGetRow(mcnnMate, mobjcommDB, mudtSYSTM(0), "SELECT * FROM SYSTM WHERE KAISYA = :P0", mudtSYSTM(0).mintKAISYA)
             If obj Is Nothing Then Return False
             mudtSYSTM(0) = obj
             Return True
@@ -285,7 +287,7 @@ Namespace Global.clsSNAME
         Public Function fncその他名_get() As Boolean
             mudtSNAME(0).mdecVALUE1 = 0
             mudtSNAME(0).mdecVALUE2 = 0
-            Dim obj As Object = fncGetRow(mcnnMate, mudtSNAME(0), "SELECT VALUE1, VALUE2 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2",
+            Dim obj As Object = fncGetRow(mcnnMate, mobjcommDB, mudtSNAME(0), "SELECT VALUE1, VALUE2 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2",
                                           mudtSNAME(0).mintKAISYA, mudtSNAME(0).mintMAIN, mudtSNAME(0).mlngSUB)
             If obj Is Nothing Then Return False
             mudtSNAME(0) = obj
@@ -294,7 +296,7 @@ Namespace Global.clsSNAME
         'その他名の名称：mintKaisya/mintMain/mlngSub → mstrSname_Name
         Public Function fncSname_Check() As Boolean
             mstrSname_Name = ""
-            Return fncGetRow(mcnnMate, Me, "SELECT NM AS Sname_Name FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", mintKaisya, mintMain, mlngSub) IsNot Nothing
+            Return fncGetRow(mcnnMate, mobjcommDB, Me, "SELECT NM AS Sname_Name FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", mintKaisya, mintMain, mlngSub) IsNot Nothing
         End Function
     End Class
 End Namespace
@@ -328,7 +330,7 @@ Namespace Global.clsTAGTR
         Public mdecTEIKA As Decimal
         'スリップ行のタグ：ラベルNo・枚数・コメント・定価・発行日
         Public Function FncTAG_KOSU_Check() As Boolean
-            Return fncGetRow(mcnnMate, Me, "SELECT LABELNO, KOSU, CM1, CM2, TEIKA, HDATE FROM TAGTR WHERE KAISYA = :P0 AND S_DATE = :P1 AND TENPO = :P2 AND DENPNO = :P3" &
+            Return fncGetRow(mcnnMate, mobjcommDB, Me, "SELECT LABELNO, KOSU, CM1, CM2, TEIKA, HDATE FROM TAGTR WHERE KAISYA = :P0 AND S_DATE = :P1 AND TENPO = :P2 AND DENPNO = :P3" &
                              " AND KUBN = :P4 AND SIIRE = :P5 AND DENP = :P6 AND SEQ = :P7 AND GYO = :P8 AND MGYO = :P9",
                              mintKAISYA, mintS_DATE, mintTENPO, mintDENPNO, mintKUBN, mintSIIRE, mintDENP, mintSEQ, mintGYO, mintMGYO) IsNot Nothing
         End Function
