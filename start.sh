@@ -1,5 +1,5 @@
 #!/bin/bash
-# Builds the program and starts it on the database named in INI/MT0322_共通設定.xml
+# Builds the program and starts it on the database named in INI/共通設定.xml
 # (made from the schema and the seed when it does not exist yet).
 # Headless: xvfb-run -a bash start.sh
 set -e

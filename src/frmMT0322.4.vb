@@ -526,7 +526,7 @@ JUMP_END:
             .mcntHP_Init()
 
             .mcntHP_NAME(0) = mXml画面定義.XmlTitle
-            .mcntHP_NAME(1) = gstrCompany
+            .mcntHP_NAME(1) = gstrName
             .mcntHP_NAME(2) = gstrVER
             .mcntHP_NAME(3) = "店舗番号:"
             .mcntHP_NAME(4) = gintIni店舗.ToString

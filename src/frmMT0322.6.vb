@@ -48,8 +48,6 @@ Partial Public Class frmMT0322
         ' gdtbTANTO.
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("CD").ToString
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("NM").ToString
-        cboTanto.Width = cboTanto.Width - lblTantoNM.Width
-        txtBiko.Focus()
 
     End Sub
 #End Region

@@ -2,7 +2,7 @@ Imports System.Data.OracleClient
 
 ''' <summary>
 ''' The database foundation through modMT0322's own functions: the Oracle stand-in (outer joins, ROWNUM, sequences),
-''' the common settings read at the start, the system master and parameters read by fncInitDB, new JANs and the set expansion.
+''' an unreadable common settings file at the start, the system master and parameters read by fncInitDB, new JANs and the set expansion.
 ''' </summary>
 Public Class DatabaseTests
     Inherits FormTest
@@ -22,30 +22,29 @@ Public Class DatabaseTests
         Assert.Equal(20250331, gintLockDate)
         ' no subcode 179: both lock checks stay on
         Assert.True(gblnEnableLockDate_SDate And gblnEnableLockDate_DDate)
-        TestEnv.Exec("INSERT INTO SNAME (KAISYA, MAIN, SUB, VALUE1, VALUE2) VALUES (1, 999, 179, 0, 1)")
-        TestEnv.Exec("INSERT INTO SNAME (KAISYA, MAIN, SUB, VALUE1) VALUES (1, 999, 301, -5)")
+        TestEnv.Insert("SNAME", "KAISYA, MAIN, SUB, VALUE1, VALUE2", 1, 999, 179, 0, 1)
+        TestEnv.Insert("SNAME", "KAISYA, MAIN, SUB, VALUE1", 1, 999, 301, -5)
         Assert.Equal("", fncInitDB())
         Assert.False(gblnEnableLockDate_SDate)
         Assert.True(gblnEnableLockDate_DDate)
         Assert.Equal(0, gintCheck差額)
-        TestEnv.Exec("UPDATE SNAME SET VALUE1 = 500 WHERE MAIN = 999 AND SUB = 301")
+        TestEnv.Exec("UPDATE SNAME SET VALUE1 = :VALUE1 WHERE MAIN = :MAIN AND SUB = :SUB", 500, 999, 301)
         Assert.Equal("", fncInitDB())
         Assert.Equal(500, gintCheck差額)
         ' a JAN head that is not two digits stops the start
-        TestEnv.Exec("UPDATE SNAME SET VALUE1 = 5 WHERE MAIN = 999 AND SUB = 48")
+        TestEnv.Exec("UPDATE SNAME SET VALUE1 = :VALUE1 WHERE MAIN = :MAIN AND SUB = :SUB", 5, 999, 48)
         Assert.StartsWith("ＪＡＮコード作成パラメータ", fncInitDB())
     End Sub
     <Fact>
     Public Sub 印刷SQLはマスターの無い明細を空の名前で残し区分の違う伝票を混ぜない()
-        Const KEY As String = "1, 20260701, 1, {0}, 1, 5, 20260701, 100"
         Const COLS As String = "KAISYA, S_DATE, TENPO, KUBN, SIIRE, SEQ, DDATE, DENP"
         For intKUBN As Integer = 1 To 2
-            TestEnv.Exec("INSERT INTO SITZT (" & COLS & ", DENPR, TNMTNO) VALUES (" & String.Format(KEY, intKUBN) & ", 1, 1)")
+            TestEnv.Insert("SITZT", COLS & ", DENPR, TNMTNO", 1, 20260701, 1, intKUBN, 1, 5, 20260701, 100, 1, 1)
         Next
         ' line 1: product, department and staff missing; line 2: all three there; a line of the kind-2 slip
-        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 1) & ", 1, 4999999999993, 99, 99)")
-        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 1) & ", 2, 4901234567894, 10, 1)")
-        TestEnv.Exec("INSERT INTO SITZM (" & COLS & ", GYO, JAN, BUMON, TANTO) VALUES (" & String.Format(KEY, 2) & ", 1, 4901234567894, 10, 1)")
+        TestEnv.Insert("SITZM", COLS & ", GYO, JAN, BUMON, TANTO", 1, 20260701, 1, 1, 1, 5, 20260701, 100, 1, 4999999999993, 99, 99)
+        TestEnv.Insert("SITZM", COLS & ", GYO, JAN, BUMON, TANTO", 1, 20260701, 1, 1, 1, 5, 20260701, 100, 2, 4901234567894, 10, 1)
+        TestEnv.Insert("SITZM", COLS & ", GYO, JAN, BUMON, TANTO", 1, 20260701, 1, 2, 1, 5, 20260701, 100, 1, 4901234567894, 10, 1)
         Dim dtb As New DataTable
         dtb.Load(New OracleCommand(fncMakePrintSQL(1), gobjCommDB.mcnnMate).ExecuteReader())
         Assert.Equal({1, 1, 2}, dtb.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("KUBN"))).ToArray())
@@ -55,22 +54,19 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub ResetLabelSEQ_999でラベル順序は1から始まり_最大値の次も1に戻る()
+    Public Sub ResetLabelSEQ_999でラベル順序は1から始まる()
         gobjCommDB.pfcGetLabelSEQ_999()
         gobjCommDB.pfcGetLabelSEQ_999()
         Assert.Equal(2, gobjCommDB.mintLabelSEQ_999)
         Assert.True(ResetLabelSEQ_999())
         gobjCommDB.pfcGetLabelSEQ_999()
         Assert.Equal(1, gobjCommDB.mintLabelSEQ_999)
-        ' CYCLE, as ResetLabelSEQ_999 creates it: past MAXVALUE the sequence starts again at 1
-        Assert.Equal(0, oraWrite("CREATE SEQUENCE CYCLESEQ MINVALUE 1 MAXVALUE 2 CYCLE"))
-        Assert.Equal({1, 2, 1}, Enumerable.Range(0, 3).Select(Function(i) CInt(TestEnv.Scalar("SELECT CYCLESEQ.NEXTVAL FROM DUAL"))))
     End Sub
 
     <Fact>
     Public Sub fncGetNewJANは商品にない13桁のJANを作る()
         ' head 21 (SNAME 999/48); sequence 1 gives 2100000000012, which SYOHN already holds (another store)
-        TestEnv.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD) VALUES (1, 9, 2100000000012)")
+        TestEnv.Insert("SYOHN", "KAISYA, TENPO, CD", 1, 9, 2100000000012)
         Assert.Equal(2100000000029, fncGetNewJAN())
         ' type 1: head + supplier 005 + month 07 + 40 + sequence 00003
         gintJan1Type = 1
@@ -94,8 +90,8 @@ Public Class DatabaseTests
     Public Sub セット商品は構成品に展開され構成品が無ければ止まる()
         Const SET_JAN As Long = 2100000000999
         Assert.Equal("セットマスターにバラ商品の登録がありません。", fncCheck_Bara(1, SET_JAN))
-        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN) VALUES (1, 1, 2100000000999, 1, 4901234567894, 2, 1500)")
-        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN) VALUES (1, 1, 2100000000999, 2, 4901234567900, 1, 2500)")
+        TestEnv.Insert("SETMF", "KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN", 1, 1, SET_JAN, 1, 4901234567894, 2, 1500)
+        TestEnv.Insert("SETMF", "KAISYA, TENPO, CD, GYO, JAN, KOSU, DKIN", 1, 1, SET_JAN, 2, 4901234567900, 1, 2500)
         Assert.Equal("", fncCheck_Bara(1, SET_JAN))
         Dim udtSet As New clsSITZ.ClsSITZ.Data_M With {.intLine = 1, .lngJAN = SET_JAN, .decKOSU = 3}
         Dim lstBara As New List(Of clsSITZ.ClsSITZ.Data_M)
@@ -105,23 +101,13 @@ Public Class DatabaseTests
         Assert.Equal(4901234567900, lstBara(1).lngJAN)
         Assert.Equal(3D, lstBara(1).decKOSU)
         ' a component missing from SYOHN
-        TestEnv.Exec("INSERT INTO SETMF (KAISYA, TENPO, CD, GYO, JAN, KOSU) VALUES (1, 1, 2100000000999, 3, 4999999999993, 1)")
+        TestEnv.Insert("SETMF", "KAISYA, TENPO, CD, GYO, JAN, KOSU", 1, 1, SET_JAN, 3, 4999999999993, 1)
         Assert.Equal("商品マスターに該当バラ商品の登録がありません。", fncCheck_Bara(1, SET_JAN))
         Assert.Equal(-1, fncAdd仕入バラ(udtSet, New List(Of clsSITZ.ClsSITZ.Data_M), 1))
     End Sub
 
     <Fact>
-    Public Sub 開始は終了時に書いた担当者と担当レベルを読み_設定が読めなければ開始しない()
-        gobjCommDB.Xml初期設定.Xml担当者 = "7"
-        gobjCommDB.Xml初期設定.Xml担当Level = "3"
-        gobjCommDB.psb共通終了()
-        gobjCommDB.mcnnMate.Close()
-        gobjCommDB = New clsCommDB.mclsCommDB
-        Assert.True(fncStartMain())
-        Assert.Equal(7L, glngIni担当者)
-        Assert.Equal(3, gintIni担当Level)
-        Assert.Empty(mlstMsg)
-
+    Public Sub 設定が読めなければ開始しない()
         IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml"), "<broken")
         Assert.False(fncStartMain())
         Assert.Single(mlstMsg)

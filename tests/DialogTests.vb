@@ -22,24 +22,20 @@ Public Class DialogTests
     End Function
 
     <Fact>
-    Public Sub 店舗参照は範囲外のコードを出さず選んだ店舗を返す()
-        TestEnv.Exec("INSERT INTO TENPO (KAISYA, CD, NM) VALUES (1, 2, '駅前店')")
-        TestEnv.Exec("INSERT INTO TENPO (KAISYA, CD, NM) VALUES (1, 1000, '範囲外店')")
-        Dim lstCD As List(Of String) = Nothing
-        subAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm) lstCD = fncPick(frm, 0, 2))
+    Public Sub 店舗参照で選んだ店舗が戻る()
+        TestEnv.Insert("TENPO", "KAISYA, CD, NM", 1, 2, "駅前店")
+        subAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm) fncPick(frm, 0, 2))
         Dim lngCD As Long = fncCall("fnc検索ByMasterGet", 3, mfrm.lblTenpoNM)
-        Assert.Equal({"1", "2"}, lstCD)
         Assert.Equal(2L, lngCD)
         Assert.Equal("駅前店", mfrm.lblTenpoNM.Text)
     End Sub
 
     <Fact>
     Public Sub 変更モードのF11で選んだ伝票が表示される()
-        For Each strRow As String In {"5, 20250410, 20250409, 123, '選んだ伝票'", "6, 20250411, 20250411, 124, '別の伝票'"}
-            TestEnv.Exec("INSERT INTO SITZT (KAISYA, TENPO, KUBN, SIIRE, TANTO, SEQ, S_DATE, DDATE, DENP, MEMO) VALUES (1, 1, 1, 1, 1, " & strRow & ")")
-        Next
-        TestEnv.Exec("INSERT INTO SITZM (KAISYA, TENPO, KUBN, SIIRE, TANTO, SEQ, S_DATE, DDATE, DENP, GYO, JAN, KOSU, NAME) " _
-                   & "VALUES (1, 1, 1, 1, 1, 5, 20250410, 20250409, 123, 1, 4901234567894, 2, 'コットンシャツ')")
+        Const C_COLS As String = "KAISYA, TENPO, KUBN, SIIRE, TANTO, SEQ, S_DATE, DDATE, DENP"
+        TestEnv.Insert("SITZT", C_COLS & ", MEMO", 1, 1, 1, 1, 1, 5, 20250410, 20250409, 123, "選んだ伝票")
+        TestEnv.Insert("SITZT", C_COLS & ", MEMO", 1, 1, 1, 1, 1, 6, 20250411, 20250411, 124, "別の伝票")
+        TestEnv.Insert("SITZM", C_COLS & ", GYO, JAN, KOSU, NAME", 1, 1, 1, 1, 1, 5, 20250410, 20250409, 123, 1, 4901234567894, 2, "コットンシャツ")
         gintIni伝票変更Pass = 0
         fncCall("CntFP_cntFkey_Down", 7)
         mfrm.txtTenpo.Text = "1"

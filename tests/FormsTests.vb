@@ -39,8 +39,8 @@ Public Class FormsTests
 
     <Fact>
     Public Sub 同一品番一覧で選んだ商品が明細に入る()
-        TestEnv.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, NM, MAKER, BUMON, SIIRE, TEIKA, DKIN, UKIN, HINBAN, COLOR, SSIZE) " &
-                     "VALUES (1, 1, 4901234567917, 'コットンシャツ', 1, 10, 1, 3900, 1800, 3900, 'CS-100', 'ブラック', 'Ｌ')")
+        TestEnv.Insert("SYOHN", "KAISYA, TENPO, CD, NM, MAKER, BUMON, SIIRE, TEIKA, DKIN, UKIN, HINBAN, COLOR, SSIZE",
+                       1, 1, 4901234567917, "コットンシャツ", 1, 10, 1, 3900, 1800, 3900, "CS-100", "ブラック", "Ｌ")
         mfrm.txtTenpo.Text = "1"
         mfrm.txtSiire.Text = "1"
         subCell("HINBAN")

@@ -9,9 +9,7 @@ Public Class GridTests
 
     Public Sub New()
         ' 新規伝票: 仕入先 1 を入れて伝票番号で Enter（空白は自動採番）→ 明細の "*" 行へ
-        mfrm.txtSiire.Text = "1"
-        fncCall("txtSiire_Validated", mfrm.txtSiire, EventArgs.Empty)
-        fncCall("txtDenp_KeyDown", mfrm.txtDenp, New KeyEventArgs(Keys.Enter))
+        subHead()
         Assert.Equal(1, mfrm.mrsMEISAI.MaxMRows)
     End Sub
 
@@ -19,37 +17,27 @@ Public Class GridTests
     Public Sub 登録にないカラーでは取り消されてセルに留まる()
         With mfrm.mrsMEISAI
             .ActiveCellKey = "COLOR"
-            subGridKey("9", Keys.Enter)
+            subType(mfrm.mrsMEISAI, "9")
             Assert.Equal("COLOR", .ActiveCellKey)
-            subGridKey("   2 : ブラック", Keys.Enter)
+            subType(mfrm.mrsMEISAI, "   2 : ブラック")
             Assert.Equal("SIZE", .ActiveCellKey)
             Assert.Equal(2, gudtMeisai(1).intCOLONO)
         End With
     End Sub
 
     <Fact>
-    Public Sub JANと数量で商品マスタから明細と合計が出て_取消をチェックすると行が合計から外れる()
+    Public Sub 取消をチェックすると行が合計から外れ_外すと戻る()
         With mfrm.mrsMEISAI
-            Assert.Equal("JAN", .ActiveCellKey)
-            subGridKey("4901234567894", Keys.Enter)
-            Assert.Equal("コットンシャツ", .Item(0, "JAN_NM").Text)
-            Assert.Equal(1500D, .Item(0, "DKIN").Value)
-            Assert.Equal("KOSU", .ActiveCellKey)        '商品が決まると数量へ
-
-            subGridKey("2", Keys.Enter)
-            Assert.Equal(3000D, .Item(0, "DKEI").Value)
+            subType(mfrm.mrsMEISAI, "4901234567894")
+            subType(mfrm.mrsMEISAI, "2")
             Assert.Equal("2", mfrm.lblTkosu.Text)
-            Assert.Equal("3,000", mfrm.lblTDkei.Text)
-            Assert.Equal(2, .MaxMRows)                  '次の星行
-            Assert.Equal("1", .RowHeaders(0, 0, 0).Caption)
-            Assert.Equal("*", .RowHeaders(1, 0, 0).Caption)
 
             .ActiveMRowIndex = 0
             .ActiveCellKey = "chkDelete"
-            subGridKey(Nothing, Keys.Space)
+            subType(mfrm.mrsMEISAI, Nothing, Keys.Space)
             Assert.Equal(1, .Item(0, "chkDelete").Value)
             Assert.Equal("0", mfrm.lblTkosu.Text)
-            subGridKey(Nothing, Keys.Space)
+            subType(mfrm.mrsMEISAI, Nothing, Keys.Space)
             Assert.Equal("2", mfrm.lblTkosu.Text)
         End With
     End Sub

@@ -3,28 +3,11 @@ Option Explicit On
 Imports System.Reflection
 
 ''' <summary>
-''' 起動・新規伝票・発注からの新規伝票・中止と終了（DESIGN.md の仕事 1・2・3・11）を、店員の操作どおり画面から通す。
+''' 起動・新規伝票・発注からの新規伝票・新規伝票の拒否・中止と終了を、店員の操作どおり画面から通す。
 ''' 見出しは入力してキーを押し、明細はグリッドの入力 TextBox へキーを送り、ファンクションキーは CntFP から押す。
 ''' </summary>
 Public Class JobEntryTests
     Inherits FormTest
-
-    'コントロールに文字を入れキーを押す（KeyPreview → フォームの KeyDown → コントロールの KeyDown）
-    Private Sub subType(ctl As Control, strText As String, Optional key As Keys = Keys.Enter)
-        If ctl Is mfrm.mrsMEISAI Then ctl = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First Else ctl.Focus()
-        Application.DoEvents()
-        If strText IsNot Nothing Then ctl.Text = strText
-        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(ctl, {Message.Create(ctl.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
-        Application.DoEvents()
-    End Sub
-
-    '見出し：仕入先 1、伝票番号は空白で Enter（自動採番）→ 明細へ
-    Private Sub subHead()
-        subType(mfrm.txtSiire, "1")
-        subType(mfrm.txtDenp, "")
-        Assert.Same(mfrm.mrsMEISAI, mfrm.ActiveControl)
-    End Sub
 
     Private Sub subF(intKey As Integer)
         mfrm.CntFP.cntFkey_Down_Chk(intKey)
@@ -34,7 +17,7 @@ Public Class JobEntryTests
     <Fact>
     Public Sub 起動すると見出しとファンクションキーが出て_未登録の担当者は参照で選び直す()
         Dim strHead() As String = mfrm.CntHP.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray
-        Assert.Equal({"仕入 入力", "サンプル商事", "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
+        Assert.Equal({"仕入 入力", "SAMPLE_APP", "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
         Assert.Equal("MT0322仕入入力", mfrm.Text)
         Assert.Equal("F1" & vbCrLf & "終了", mfrm.CntFP.Controls.OfType(Of Button).First.Text)
         Assert.Equal({True, False}, {mfrm.CntFP.mcntFPintF_FUNC(1), mfrm.CntFP.mcntFPintF_FUNC(12)})
@@ -60,6 +43,7 @@ Public Class JobEntryTests
     Public Sub 新規伝票はJANの行と新しい商品の行を合計しF12で登録する()
         subType(mfrm.txtBiko, "初回入荷")
         subHead()
+        Assert.Same(mfrm.mrsMEISAI, mfrm.ActiveControl)
         Dim lngDenp As Long = CLng(mfrm.txtDenp.Text)
         Dim grd As Control = mfrm.mrsMEISAI
         subType(grd, "4901234567894")
@@ -78,25 +62,45 @@ Public Class JobEntryTests
 
         subF(12)
         Assert.Empty(mlstMsg)
-        Assert.Equal(2L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = " & lngDenp))
-        Assert.Equal("5400/初回入荷", TestEnv.Scalar("SELECT TDKEIN || '/' || TRIM(MEMO) FROM SITZT WHERE DENP = " & lngDenp))
-        Dim lngJAN As Long = CLng(TestEnv.Scalar("SELECT JAN FROM SITZM WHERE GYO = 2 AND DENP = " & lngDenp))
+        Assert.Equal(2L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = :DENP", lngDenp))
+        Assert.Equal("5400/初回入荷", TestEnv.Scalar("SELECT TDKEIN || '/' || TRIM(MEMO) FROM SITZT WHERE DENP = :DENP", lngDenp))
+        Dim lngJAN As Long = CLng(TestEnv.Scalar("SELECT JAN FROM SITZM WHERE GYO = :GYO AND DENP = :DENP", 2, lngDenp))
         Assert.StartsWith("21", lngJAN.ToString)        '自社 JAN で商品マスタに登録
-        Assert.Equal("新商品", TestEnv.Scalar("SELECT NM FROM SYOHN WHERE CD = " & lngJAN))
+        Assert.Equal("新商品", TestEnv.Scalar("SELECT NM FROM SYOHN WHERE CD = :CD", lngJAN))
         Assert.Equal("", mfrm.txtDenp.Text)            '画面は次の伝票へ
     End Sub
 
     <Fact>
     Public Sub 発注伝票番号で読んだ明細をF12で登録すると発注明細に仕入数と完了日が入る()
-        TestEnv.Exec("INSERT INTO HACYT (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, TANTO) VALUES (1, 20260105, 1, 1, 1, 77, 1)")
-        TestEnv.Exec("INSERT INTO HACYM (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS)" &
-                     " VALUES (1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 4, 1500, 1650, 3900, 4290)")
+        TestEnv.Insert("HACYT", "KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, TANTO", 1, 20260105, 1, 1, 1, 77, 1)
+        TestEnv.Insert("HACYM", "KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, TANTO, MAKER, BUMON, JAN, KOSU, DKIN, DKINS, UKIN, UKINS",
+                       1, 20260105, 1, 1, 1, 77, 1, 1, 1, 10, 4901234567894, 4, 1500, 1650, 3900, 4290)
         subType(mfrm.txtH_Denp, "77")
         Assert.Equal({"4", "1", "東京衣料"}, {mfrm.lblTkosu.Text, mfrm.txtSiire.Text, mfrm.lblSiireNM.Text})
         subType(mfrm.txtDenp, "")                       '伝票番号は空白で Enter（自動採番）
         subF(12)
         Assert.Empty(mlstMsg)
-        Assert.Equal("4/" & Format(Today, "yyyyMMdd"), CStr(TestEnv.Scalar("SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = 77")))
+        Assert.Equal("4/" & Format(Today, "yyyyMMdd"), CStr(TestEnv.Scalar("SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = :DENP", 77)))
+    End Sub
+
+    <Fact>
+    Public Sub 新規伝票はロック日以前の処理日付と既にある伝票番号を拒む()
+        'SYSTM のロック日 2025/03/31 以前の処理日付：メッセージを出して処理日付に留まる
+        subType(mfrm.txtSDate, "20250331")
+        Assert.Equal({"仕入ロック日 2025/03/31 以前は入力出来ません"}, mlstMsg)
+        Assert.Same(mfrm.txtSDate, mfrm.ActiveControl)
+        mlstMsg.Clear()
+        subType(mfrm.txtSDate, "20250401")
+        Assert.Empty(mlstMsg)
+
+        '見出しを通った伝票番号 500 を明細の入力中に別の端末が登録した：F12 は拒んで登録しない
+        subHead("500")
+        subType(mfrm.mrsMEISAI, "4901234567894")
+        subType(mfrm.mrsMEISAI, "2")
+        TestEnv.Insert("SITZT", "KAISYA, S_DATE, TENPO, KUBN, SIIRE, SEQ, DDATE, DENP", 1, 20250401, 1, 1, 1, 99, fncCheck_CInt(mfrm.txtDDate.Text), 500)
+        subF(12)
+        Assert.Equal("既にこの伝票はあります。 処理を中止します。", mlstMsg.Last)     'タグ番号の問いの後
+        Assert.Equal(0L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = :DENP", 500))
     End Sub
 
     <Fact>
@@ -107,7 +111,7 @@ Public Class JobEntryTests
         Assert.Equal({"", "", "0"}, {mfrm.txtSiire.Text, mfrm.txtDenp.Text, CStr(mfrm.mrsMEISAI.MaxMRows)})
         Assert.True(mfrm.txtSiire.Enabled)
 
-        TestEnv.Exec("INSERT INTO TANTO (KAISYA, CD, NM, PASSWORD, TLEVEL) VALUES (1, 7, '鈴木', 0, 9)")
+        TestEnv.Insert("TANTO", "KAISYA, CD, NM, PASSWORD, TLEVEL", 1, 7, "鈴木", 0, 9)
         glngIni担当者 = 7                                 '担当者変更（F13）の後
         subF(1)
         Assert.False(mfrm.Visible)

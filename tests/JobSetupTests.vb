@@ -3,18 +3,11 @@ Option Explicit On
 Imports System.Reflection
 
 ''' <summary>
-''' 仕事 8～10 を担当者の操作どおりに：F17 の画面設定（一覧の編集と登録）、F13（Shift+F1）の担当者変更、日付欄の Home キーのカレンダー。
-''' マスタ参照の範囲は DialogTests が見る。
+''' 画面設定・担当者変更・参照を担当者の操作どおりに：F17 の画面設定（一覧の編集と登録）、F13（Shift+F1）の担当者変更、
+''' 担当者コンボ、日付欄の Home キーのカレンダー。
 ''' </summary>
 Public Class JobSetupTests
     Inherits FormTest
-
-    'Shift を押したままファンクションキー（F1～F12 → F13～F24）
-    Private Sub subShiftKey(keyData As Keys)
-        subKey(Keys.ShiftKey Or Keys.Shift)
-        subKey(keyData Or Keys.Shift)
-        fncCall("frmMT0322_KeyUp", mfrm, New KeyEventArgs(Keys.ShiftKey))
-    End Sub
 
     'コントロール上でのキー押下（KeyDown イベント）
     Private Sub subCtlKey(ctl As Control, keyData As Keys)
@@ -45,7 +38,7 @@ Public Class JobSetupTests
 
     <Fact>
     Public Sub Shift_F1で選んだ担当者はパスワードが合えばヘッダーに出る()
-        TestEnv.Exec("INSERT INTO TANTO (KAISYA, CD, NM, PASSWORD, TLEVEL) VALUES (1, 2, '鈴木　花子', 1234, 5)")
+        TestEnv.Insert("TANTO", "KAISYA, CD, NM, PASSWORD, TLEVEL", 1, 2, "鈴木　花子", 1234, 5)
         subAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm)
                                                        Dim grd As DataGridView = frm.Controls.OfType(Of DataGridView).First
                                                        grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "2").Cells(0)
@@ -64,6 +57,24 @@ Public Class JobSetupTests
         Assert.True(blnPass)
         Assert.Equal(2L, glngIni担当者)
         Assert.Empty(mlstMsg)
+    End Sub
+
+    <Fact>
+    Public Sub 担当者コンボで続けて選ぶとその担当者が入り_コンボの幅は元のまま備考へ進む()
+        TestEnv.Insert("TANTO", "KAISYA, CD, NM, PASSWORD, TLEVEL", 1, 2, "鈴木　花子", 0, 9)
+        subMF_Index_Get_Tanto(mfrm.cboTanto)            '画面の読込と同じく担当者一覧を読み直す
+        Dim intWidth As Integer = mfrm.cboTanto.Width
+        For Each intIndex As Integer In {0, 1}
+            '▼で開き、一覧から選び、閉じる
+            For Each strEvent As String In {"OnDropDown", "OnSelectionChangeCommitted", "OnDropDownClosed"}
+                If strEvent = "OnSelectionChangeCommitted" Then mfrm.cboTanto.SelectedIndex = intIndex
+                GetType(ComboBox).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm.cboTanto, {EventArgs.Empty})
+                Application.DoEvents()
+            Next
+            Assert.Equal(intWidth, mfrm.cboTanto.Width)
+        Next
+        Assert.Equal({"2", "鈴木　花子"}, {mfrm.txtTanto.Text, mfrm.lblTantoNM.Text})
+        Assert.Same(mfrm.txtBiko, mfrm.ActiveControl)
     End Sub
 
     <Fact>

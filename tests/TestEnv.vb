@@ -24,14 +24,28 @@ Public Module TestEnv
         Assert.Equal("", fncInitDB())
     End Sub
 
-    ''' <summary>Runs one statement (Oracle SQL, through the stand-in) on the program's connection.</summary>
-    Public Function Exec(strSQL As String) As Integer
-        Return New OracleCommand(strSQL, gobjCommDB.mcnnMate).ExecuteNonQuery()
+    ''' <summary>Runs one statement (Oracle SQL, through the stand-in) on the program's connection; its :names take objValues in order.</summary>
+    Public Function Exec(strSQL As String, ParamArray objValues() As Object) As Integer
+        Return fncCommand(strSQL, objValues).ExecuteNonQuery()
     End Function
 
     ''' <summary>First column of the first row, or Nothing.</summary>
-    Public Function Scalar(strSQL As String) As Object
-        Return New OracleCommand(strSQL, gobjCommDB.mcnnMate).ExecuteScalar()
+    Public Function Scalar(strSQL As String, ParamArray objValues() As Object) As Object
+        Return fncCommand(strSQL, objValues).ExecuteScalar()
+    End Function
+
+    ''' <summary>A row of strTable: the columns strCols ("A, B, …") take objValues.</summary>
+    Public Sub Insert(strTable As String, strCols As String, ParamArray objValues() As Object)
+        Exec("INSERT INTO " & strTable & " (" & strCols & ") VALUES (:" & strCols.Replace(", ", ", :") & ")", objValues)
+    End Sub
+
+    Private Function fncCommand(strSQL As String, objValues() As Object) As OracleCommand
+        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
+        Dim mtcNames As Text.RegularExpressions.MatchCollection = Text.RegularExpressions.Regex.Matches(strSQL, ":(\w+)")
+        For i As Integer = 0 To objValues.Length - 1
+            cmd.Parameters.AddWithValue(mtcNames(i).Groups(1).Value, objValues(i))
+        Next
+        Return cmd
     End Function
 End Module
 
@@ -89,16 +103,30 @@ Public MustInherit Class FormTest
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A function key pressed with Shift held (F1～F12 → F13～F24).</summary>
+    Protected Sub subShiftKey(keyData As Keys)
+        subKey(Keys.ShiftKey Or Keys.Shift)
+        subKey(keyData Or Keys.Shift)
+        fncCall("frmMT0322_KeyUp", mfrm, New KeyEventArgs(Keys.ShiftKey))
+    End Sub
+
     ''' <summary>
-    ''' Text typed into the grid's input TextBox (Nothing leaves it) and a key sent to it as WM_KEYDOWN: the form's
-    ''' KeyPreview, then the grid's KeyDown and its move.
+    ''' Text typed into a control (Nothing leaves it; the grid means its input TextBox) and a key sent to it as
+    ''' WM_KEYDOWN: the form's KeyPreview, then the control's KeyDown (and the grid's move).
     ''' </summary>
-    Protected Sub subGridKey(strText As String, key As Keys)
-        Dim txt As TextBox = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First
-        If strText IsNot Nothing Then txt.Text = strText
-        GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(txt, {Message.Create(txt.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+    Protected Sub subType(ctl As Control, strText As String, Optional key As Keys = Keys.Enter)
+        If ctl Is mfrm.mrsMEISAI Then ctl = mfrm.mrsMEISAI.Controls.OfType(Of TextBox).First Else ctl.Focus()
         Application.DoEvents()
+        If strText IsNot Nothing Then ctl.Text = strText
+        GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(ctl, {Message.Create(ctl.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The header as a clerk types it: supplier 1, then the slip number (blank: numbered) and Enter.</summary>
+    Protected Sub subHead(Optional strDenp As String = "")
+        subType(mfrm.txtSiire, "1")
+        subType(mfrm.txtDenp, strDenp)
     End Sub
 
     ''' <summary>

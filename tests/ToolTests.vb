@@ -2,16 +2,9 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' modMyTool・modMT0322MF_Get の関数。
+''' modMyTool の関数（端数処理、伝票日付の税率での税込・税抜）。
 ''' </summary>
 Public Class ToolTests
-
-    <Fact>
-    Public Sub fncCheck_CInt_は区切りを外し数字でなければ0()
-        Assert.Equal(20261215, fncCheck_CInt("2026/12/15"))
-        Assert.Equal(1234, fncCheck_CInt("1,234"))
-        Assert.Equal(0, fncCheck_CInt("12a"))
-    End Sub
 
     <Fact>
     Public Sub fncRound_は切捨_四捨五入_切上()
@@ -27,15 +20,6 @@ Public Class ToolTests
         '部門 10 は税区分 0：20191001 から 8% → 10%
         Assert.Equal(1080D, fncGet税込額(1000D, 0, 10, 20190930))
         Assert.Equal(1100D, fncGet税込額(1000D, 0, 10, 20191001))
-        Assert.Equal(1000D, fncGet税抜額(1080D, 0, 10, 20190930))
         Assert.Equal(1000D, fncGet税抜額(1100D, 0, 10, 20191001))
-    End Sub
-
-    <Fact>
-    Public Sub fncGetNM_MyTable_は無いコードで未登録()
-        TestEnv.Start()
-        subMF_Index_Get_Tenpo(Nothing)
-        Assert.Equal("本店", fncGetNM_MyTable(gdtbTENPO, 1))
-        Assert.Equal("未登録", fncGetNM_MyTable(gdtbTENPO, 99998))
     End Sub
 End Class

@@ -1,4 +1,5 @@
-' Stand-in for DataDynamics ActiveReports, only the members MT0322 calls (a plain report walker, no renderer).
+' Stand-in for DataDynamics ActiveReports, only the members MT0322 calls: a plain report walker that draws its pages
+' (lines, boxes and text) in the preview and to the printer.
 Option Strict Off
 Option Explicit On
 Imports System.Drawing
@@ -472,9 +473,12 @@ Namespace Global.DataDynamics.ActiveReports.Document
                 pdc.DefaultPageSettings.Landscape = Printer.Landscape
                 AddHandler pdc.PrintPage,
                     Sub(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
-                        Dim sngDpi As Single = e.Graphics.DpiX
-                        e.Graphics.PageUnit = GraphicsUnit.Pixel
-                        Pages(intPage).subDraw(e.Graphics, sngDpi, -e.PageSettings.HardMarginX * sngDpi / 100, -e.PageSettings.HardMarginY * sngDpi / 100)
+                        'Mono の印刷は DrawString の文字を落とすので、プレビューと同じ絵を画像にして頁に置く(位置は 1/100 インチ)
+                        Using bmp As New Bitmap(CInt(sngPageWidth * 200), CInt(sngPageHeight * 200)), g As Graphics = Graphics.FromImage(bmp)
+                            g.Clear(Color.White)
+                            Pages(intPage).subDraw(g, 200, 0, 0)
+                            e.Graphics.DrawImage(bmp, -e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, sngPageWidth * 100, sngPageHeight * 100)
+                        End Using
                         intPage += 1
                         e.HasMorePages = intPage < Pages.Count
                     End Sub

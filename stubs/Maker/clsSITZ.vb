@@ -246,26 +246,14 @@ Namespace Global.clsSITZ
         End Function
 
         '---------------------------------------------------------------------------
-        ' 削除 (DELDATE = 本日)。発注明細から仕入数を戻し、発注数に届かなければ未完了に戻す
+        ' 削除 (DELDATE = 本日)。発注明細は mudtM(1..mintM_udt_Max) の仕入数と完了日に
         ' blnCommit False: mtrnOracle を開いたままにする
         '---------------------------------------------------------------------------
         Public Function FncSITZ_Delete_Syori(Optional ByVal blnCommit As Boolean = True) As Boolean
-            Dim strSQL As String = "SELECT KOSU, HSDATE, HTENPO, HSIIRE, HDENP, HGYO FROM SITZM" & C_WHERE_M & " AND BGYO = 0 AND HDENP <> 0"
+            Dim strSQL As String = ""
             mtrnOracle = mcnnMate.BeginTransaction()
             Try
-                Dim lst As New List(Of Dictionary(Of String, Object))
-                Dim rdr As OracleDataReader = fncCmd(mcnnMate, mtrnOracle, strSQL, fncKeyDic()).ExecuteReader()
-                Do While rdr.Read()
-                    lst.Add(New Dictionary(Of String, Object) From {
-                        {"KOSU", rdr("KOSU")}, {"KAISYA", mintKaisya}, {"S_DATE", rdr("HSDATE")}, {"TENPO", rdr("HTENPO")},
-                        {"SIIRE", rdr("HSIIRE")}, {"DENP", rdr("HDENP")}, {"GYO", rdr("HGYO")}})
-                Loop
-                rdr.Close()
-                strSQL = "UPDATE HACYM SET SIKOSU = SIKOSU - :KOSU, SIENDDATE = CASE WHEN SIKOSU - :KOSU < KOSU THEN 0 ELSE SIENDDATE END" &
-                    " WHERE KAISYA = :KAISYA AND S_DATE = :S_DATE AND TENPO = :TENPO AND KUBN = 1 AND SIIRE = :SIIRE AND DENP = :DENP AND GYO = :GYO"
-                For Each dic As Dictionary(Of String, Object) In lst
-                    fncCmd(mcnnMate, mtrnOracle, strSQL, dic).ExecuteNonQuery()
-                Next
+                subHACYM(False)
                 strSQL = "DELETE FROM TAGTR" & C_WHERE_TAG
                 fncCmd(mcnnMate, mtrnOracle, strSQL, fncKeyDic()).ExecuteNonQuery()
                 strSQL = "UPDATE SITZT SET DELDATE = :DELDATE" & C_WHERE_SEQ
@@ -361,20 +349,9 @@ Namespace Global.clsSITZ
         Private Sub subMeisai(ByVal blnNew As Boolean)
             Dim intGYO As Integer = 0
             Dim dic As Dictionary(Of String, Object)
+            subHACYM(blnNew)
             For i As Integer = 1 To mintM_udt_Max
                 Dim udtM As Data_M = mudtM(i)
-                ' 発注明細: 仕入数と完了日、仕入日と仕入伝票は 0 でなければ
-                If udtM.intHDenp <> 0 And Not (blnNew And udtM.intchkDelete = 1) Then
-                    dic = New Dictionary(Of String, Object) From {
-                        {"SIKOSU", udtM.intHSIKosu}, {"SIENDDATE", udtM.intHSIENDDate}, {"SIDATE", udtM.intHSIDate},
-                        {"SIDENP", udtM.intHSIDenp}, {"KAISYA", mintKaisya}, {"S_DATE", udtM.intHSDate},
-                        {"TENPO", udtM.intHTenpo}, {"SIIRE", udtM.intHSiire}, {"DENP", udtM.intHDenp}, {"GYO", udtM.intHGyo}}
-                    fncCmd(mcnnMate, mtrnOracle, "UPDATE HACYM SET SIKOSU = :SIKOSU, SIENDDATE = :SIENDDATE" &
-                        ", SIDATE = CASE WHEN :SIDATE = 0 THEN SIDATE ELSE :SIDATE END" &
-                        ", SIDENP = CASE WHEN :SIDENP = 0 THEN SIDENP ELSE :SIDENP END" &
-                        " WHERE KAISYA = :KAISYA AND S_DATE = :S_DATE AND TENPO = :TENPO AND KUBN = 1" &
-                        " AND SIIRE = :SIIRE AND DENP = :DENP AND GYO = :GYO", dic).ExecuteNonQuery()
-                End If
                 If udtM.intchkDelete = 1 Then Continue For
 
                 intGYO += 1
@@ -410,6 +387,23 @@ Namespace Global.clsSITZ
                     dic("CM2") = udtM.intCM2 : dic("TEIKA") = udtM.decTAGTEIKA : dic("HDATE") = 0
                     subInsertRow("TAGTR", dic)
                 End If
+            Next
+        End Sub
+
+        ' 発注明細: mudtM(1..mintM_udt_Max) の仕入数と完了日、仕入日と仕入伝票は 0 でなければ (blnNew: 取消行は除く)
+        Private Sub subHACYM(ByVal blnNew As Boolean)
+            For i As Integer = 1 To mintM_udt_Max
+                Dim udtM As Data_M = mudtM(i)
+                If udtM.intHDenp = 0 Or (blnNew And udtM.intchkDelete = 1) Then Continue For
+                Dim dic As New Dictionary(Of String, Object) From {
+                    {"SIKOSU", udtM.intHSIKosu}, {"SIENDDATE", udtM.intHSIENDDate}, {"SIDATE", udtM.intHSIDate},
+                    {"SIDENP", udtM.intHSIDenp}, {"KAISYA", mintKaisya}, {"S_DATE", udtM.intHSDate},
+                    {"TENPO", udtM.intHTenpo}, {"SIIRE", udtM.intHSiire}, {"DENP", udtM.intHDenp}, {"GYO", udtM.intHGyo}}
+                fncCmd(mcnnMate, mtrnOracle, "UPDATE HACYM SET SIKOSU = :SIKOSU, SIENDDATE = :SIENDDATE" &
+                    ", SIDATE = CASE WHEN :SIDATE = 0 THEN SIDATE ELSE :SIDATE END" &
+                    ", SIDENP = CASE WHEN :SIDENP = 0 THEN SIDENP ELSE :SIDENP END" &
+                    " WHERE KAISYA = :KAISYA AND S_DATE = :S_DATE AND TENPO = :TENPO AND KUBN = 1" &
+                    " AND SIIRE = :SIIRE AND DENP = :DENP AND GYO = :GYO", dic).ExecuteNonQuery()
             Next
         End Sub
 
