@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports System.Reflection
 
 ''' <summary>
 ''' 起動・新規伝票・発注からの新規伝票・新規伝票の拒否・中止と終了を、店員の操作どおり画面から通す。
