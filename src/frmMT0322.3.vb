@@ -198,19 +198,19 @@ Partial Public Class frmMT0322
         pnlKey.Enabled = True
 
 
-        ' 99999 means no fixed store. Any other value locks the store controls to that store.
+        ' 99999 means no fixed store, and the default store is shown. Any other value locks the store
+        ' controls to that store.
         If gintIni処理店舗 <> 99999 Then
             txtTenpo.Text = gintIni処理店舗.ToString
             txtTenpo.Enabled = False
             lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
             cboTenpo.Enabled = False
             lblTenpoCD.Enabled = False
+        Else
+            '処理日付を初期化・・・
+            txtTenpo.Text = gintIni店舗.ToString
+            lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
         End If
-
-
-        '処理日付を初期化・・・
-        txtTenpo.Text = gintIni店舗.ToString
-        lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
         If gbln数量小数桁 = True Then
             ' The template is copied, its quantity column editor is replaced, and it is assigned

@@ -549,11 +549,12 @@ Partial Public Class frmMT0322
                             Me.lblTenpoNM.Text = ""
                         End If
 
-                        ' The store code and name left on screen after this case always come
-                        ' from gintIni店舗.
-                        mctrlKey(intI).Text = gintIni店舗.ToString
+                        ' With no processing store, the store code and name come from gintIni店舗.
+                        If gintIni処理店舗 = 99999 Then
+                            mctrlKey(intI).Text = gintIni店舗.ToString
 
-                        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)        '　初期値の表示
+                            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)        '　初期値の表示
+                        End If
 
                     Case Is = 6               '仕入先　NnsTextBox2(.TextBox2)
 

@@ -301,7 +301,7 @@ Partial Public Class frmMT0322
         If gudtMeisai(intMRow + 1).strHINBAN = Trim(mrsMEISAI.ActiveCell.Text) Then Return 0
 
         ' The part number is stored before the lookup, so a repeat of the same text returns at the
-        ' check above without another lookup.
+        ' check above without another lookup. A failed department lookup clears it again.
         gudtMeisai(intMRow + 1).strHINBAN = (strHINBAN)
 
         Dim intカウント As Integer
@@ -324,6 +324,7 @@ Partial Public Class frmMT0322
                     'NG don't get bumon code
                     strMsg = "該当の部門コードの登録がありません。"
                     MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    gudtMeisai(intMRow + 1).strHINBAN = ""
                     Return -1
                 End If
 
@@ -396,7 +397,7 @@ Partial Public Class frmMT0322
                         .decDKIN = .decDKINS
 
                     Case Else   'エラー
-                        strMsg = "税区分データが不正です。  SIRTAX = " & gudtMeisai(intMRow + 1).intSIRTAX.ToString
+                        strMsg = "税区分データが不正です。  SIRTAX = " & gobjBumon.mudtBUMON(0).mintSIRTAX.ToString
                 End Select
             End With
         Else

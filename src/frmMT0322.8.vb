@@ -396,9 +396,8 @@ Partial Public Class frmMT0322
         gudtGoukei.decTUKEIS = decTUKEIS
         gudtGoukei.decTUKEIN = decTUKEIN
         gudtGoukei.decNEBIKI = 0
-        ' txtUnsou must already hold a number here. CDec raises on empty text, and the fill with
-        ' "0" in subTotal_ALL runs only later.
-        gudtGoukei.decSORYO = CDec(txtUnsou.Text)
+        ' An empty txtUnsou counts as 0 here; the fill with "0" in subTotal_ALL runs only later.
+        gudtGoukei.decSORYO = CDec(fncCheck_CLng(txtUnsou.Text))
         '2017-1056 対応 消費税額追加 2017.10.24
         gudtGoukei.decTAXKIN = CDec(fncCheck_CLng(txtTAX.Text))
 

@@ -578,7 +578,7 @@ Partial Public Class frmMT0322
         gudtMeisai(intIndex).intKIKAKCD5 = udtSYOHN.mintKIKAKCD5
         gudtMeisai(intIndex).intKIKAKCD6 = udtSYOHN.mintKIKAKCD6
         gudtMeisai(intIndex).intHINKUBN1 = udtSYOHN.mintHINKUBN1
-        gudtMeisai(intIndex).intHINKUBN2 = udtSYOHN.mintKIKAKCD2
+        gudtMeisai(intIndex).intHINKUBN2 = udtSYOHN.mintHINKUBN2
         gudtMeisai(intIndex).intGENKA = udtSYOHN.mintGENKA                  ' 原価表示
 
         gudtMeisai(intIndex).intPRES = udtSYOHN.mintPRES
@@ -593,7 +593,7 @@ Partial Public Class frmMT0322
         End If
         gudtMeisai(intIndex).strCOLONAME = udtSYOHN.mstrCOLOR
         gudtMeisai(intIndex).strSIZENAME = udtSYOHN.mstrSSIZE
-        gudtMeisai(intIndex).strKISETUNM = udtSYOHN.mstrCOLOR
+        gudtMeisai(intIndex).strKISETUNM = fncGetNM_MyTable(gdtb季節, udtSYOHN.mintKISETU)
 
         gudtMeisai(intIndex).intSIRTAX = udtSYOHN.mintSIRTAX
         If gintTagNDATE = 2 Then gudtMeisai(intIndex).intNDATE = udtSYOHN.mintSSDATE

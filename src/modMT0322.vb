@@ -757,11 +757,11 @@ Module modMT0322
             ' The sign is flipped in place, so running this twice on the same rows restores the
             ' stored signs.
             If intKUBN = 2 Or intKUBN = 12 Then
-                drwPrint!KOSU = -1 * CInt(drwPrint.Item("KOSU"))
+                drwPrint!KOSU = -1 * CDec(drwPrint.Item("KOSU"))
                 drwPrint!DKEIN = -1 * CDec(drwPrint.Item("DKEIN"))
                 drwPrint!UKEIN = -1 * CDec(drwPrint.Item("UKEIN"))
                 'add start 20121015 接続伝票で同じ伝票を印刷してしまう 
-                drwPrint!TKOSU = -1 * CInt(drwPrint.Item("TKOSU"))
+                drwPrint!TKOSU = -1 * CDec(drwPrint.Item("TKOSU"))
                 drwPrint!TDKEIN = -1 * CDec(drwPrint.Item("TDKEIN"))
                 drwPrint!TUKEIN = -1 * CDec(drwPrint.Item("TUKEIN"))
                 'add end 20121015
@@ -952,7 +952,7 @@ Module modMT0322
     Public Function fncGetSameDataJAN(udtM As clsSITZ.ClsSITZ.Data_M, intTenpo As Integer) As Long
 
         Dim strSQL As String = ""
-        Dim OraReader As OracleClient.OracleDataReader
+        Dim OraReader As OracleClient.OracleDataReader = Nothing
         Dim OraCmd As New OracleClient.OracleCommand
         Dim Ex As Exception
         Dim lngJAN As Long = 0
@@ -996,6 +996,10 @@ Module modMT0322
             gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL)
             lngJAN = -1
         End Try
+
+        If OraReader IsNot Nothing AndAlso OraReader.IsClosed = False Then
+            OraReader.Close()
+        End If
 
         Return lngJAN
 

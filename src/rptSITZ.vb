@@ -454,13 +454,13 @@ Public Class rptSITZ
 
         txtLINE.Value = mintLineGyo
 
-        ' Sets a break after the twelfth row and restarts the page count. For example, rows 1–12
-        ' print on page 1, row 13 opens page 2 and its count starts at 1 again, and row 24 ends
-        ' page 2. NewPage must go back to None on other rows, because the setting stays on the
-        ' section.
-        If mintLineCnt >= 12 Then
-            Me.Detail.NewPage = NewPage.After
-            mintLineCnt = 0
+        ' Sets a break before the thirteenth row and restarts the page count. For example, rows 1–12
+        ' print on page 1, row 13 opens page 2 and its count starts at 1 again, and row 25 opens
+        ' page 3, so a slip of exactly twelve rows keeps its totals on page 1. NewPage must go back
+        ' to None on other rows, because the setting stays on the section.
+        If mintLineCnt > 12 Then
+            Me.Detail.NewPage = NewPage.Before
+            mintLineCnt = 1
         Else
             Me.Detail.NewPage = NewPage.None
         End If

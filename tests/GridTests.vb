@@ -26,6 +26,37 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub 部門が未登録の税区分9の品番は入れ直しても取り消される()
+        TestEnv.Insert("SYOHN", "KAISYA, TENPO, CD, NM, MAKER, BUMON, SIRTAX, SIIRE, HINBAN", 1, 1, 4901234567917, "旧商品", 1, 99, 9, 1, "OLD-9")
+        With mfrm.mrsMEISAI
+            subType(mfrm.mrsMEISAI, "0")                'JAN なし・メーカー 1
+            subType(mfrm.mrsMEISAI, "1")
+            For Each intCount As Integer In {1, 2}
+                subType(mfrm.mrsMEISAI, "OLD-9")
+                Assert.Equal(intCount, mlstMsg.Count)
+                Assert.Equal("該当の部門コードの登録がありません。", mlstMsg.Last)
+                Assert.Equal("HINBAN", .ActiveCellKey)
+            Next
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub JANの行は商品の品種区分を持ち_運送費が空でも合計して登録する()
+        TestEnv.Exec("UPDATE SYOHN SET KIKAKCD2 = :KIKAKCD2, HINKUBN2 = :HINKUBN2 WHERE CD = :CD", 5, 7, 4901234567894)
+        subType(mfrm.mrsMEISAI, "4901234567894")
+        subType(mfrm.mrsMEISAI, "2")
+        Assert.Equal(7, gudtMeisai(1).intHINKUBN2)
+
+        '運送費を消したまま F12
+        mfrm.txtUnsou.Focus()
+        mfrm.txtUnsou.Text = ""
+        mdlgMsgAnswer = DialogResult.No                 'タグ番号の問い
+        subKey(Keys.F12)
+        Assert.Equal(0, mfrm.mrsMEISAI.MaxMRows)
+        Assert.Equal(0D, TestEnv.Scalar("SELECT SORYO FROM SITZT WHERE TDKEIN = :TDKEIN", 3000))
+    End Sub
+
+    <Fact>
     Public Sub 取消をチェックすると行が合計から外れ_外すと戻る()
         With mfrm.mrsMEISAI
             subType(mfrm.mrsMEISAI, "4901234567894")

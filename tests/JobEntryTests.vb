@@ -39,6 +39,23 @@ Public Class JobEntryTests
     End Sub
 
     <Fact>
+    Public Sub 処理店舗の設定があると店舗はその店舗に固定され_F3の後も変わらない()
+        TestEnv.Insert("TENPO", "KAISYA, CD, NM", 1, 2, "支店")
+        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
+        IO.File.WriteAllText(strIni, IO.File.ReadAllText(strIni).Replace("<Xml処理店舗>1<", "<Xml処理店舗>2<"))
+        Using frm As New frmMT0322
+            frm.Show()
+            Application.DoEvents()
+            Assert.Equal({"2", "支店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
+            Assert.False(frm.txtTenpo.Enabled)
+            frm.CntFP.cntFkey_Down_Chk(3)
+            Application.DoEvents()
+            Assert.Equal({"2", "支店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
+        End Using
+        Assert.Empty(mlstMsg)
+    End Sub
+
+    <Fact>
     Public Sub 新規伝票はJANの行と新しい商品の行を合計しF12で登録する()
         subType(mfrm.txtBiko, "初回入荷")
         subHead()

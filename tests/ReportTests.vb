@@ -69,13 +69,30 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub 十三行の伝票は十二行で改頁し行番号は続く()
+    Public Sub 数量小数桁の返品は数量を丸めずに符号反転()
+        gbln数量小数桁 = True
+        subAddLine(2, 201, 1, 0, 1)
+        mdtb.Rows(0)!KOSU = 1.5D
+        mdtb.Rows(0)!TKOSU = 1.5D
+        Dim lstPages As List(Of Page) = fncRun()
+
+        Assert.Equal({"-1.50"}, fncTexts(lstPages(0), "txtKOSU"))
+        Assert.Equal({"-1.50"}, fncTexts(lstPages(0), "txtTKOSU"))
+    End Sub
+
+    <Fact>
+    Public Sub 十三行の伝票は十二行で改頁し行番号は続き_十二行の伝票は合計まで一頁()
         For intGyo As Integer = 1 To 13
             subAddLine(1, 500, intGyo, 0, 13)
         Next
+        For intGyo As Integer = 1 To 12
+            subAddLine(1, 600, intGyo, 0, 12)
+        Next
         Dim lstPages As List(Of Page) = fncRun()
 
-        Assert.Equal(2, lstPages.Count)
+        Assert.Equal(3, lstPages.Count)
+        Assert.Equal({"36"}, fncTexts(lstPages(2), "txtTKOSU"))
+        Assert.Empty(fncTexts(lstPages(2), "txtPageNum"))
         Assert.Equal(Enumerable.Range(1, 12).Select(Function(i) i.ToString()).ToArray(), fncTexts(lstPages(0), "txtLINE"))
         Assert.Equal({"13"}, fncTexts(lstPages(1), "txtLINE"))
         '表題・伝票番号は各頁に、頁番号は「500 - 2」の形、合計は最終頁だけ

@@ -112,6 +112,7 @@ Namespace Global.clsSYOHN
             Public mintKIKAKCD5 As Integer
             Public mintKIKAKCD6 As Integer
             Public mintHINKUBN1 As Integer
+            Public mintHINKUBN2 As Integer
             Public mintGENKA As Integer
             Public mintPRES As Integer
             Public mstrCOLOR As String
