@@ -545,12 +545,7 @@ Partial Public Class frmMT0322
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)        '　初期値の表示
 
                         Else
-                            mctrlKey(intI).Text = ""
-                            Me.lblTenpoNM.Text = ""
-                        End If
-
-                        ' With no processing store, the store code and name come from gintIni店舗.
-                        If gintIni処理店舗 = 99999 Then
+                            ' With no processing store, the store code and name come from gintIni店舗.
                             mctrlKey(intI).Text = gintIni店舗.ToString
 
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)        '　初期値の表示
