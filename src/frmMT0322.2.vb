@@ -1,4 +1,0 @@
-Partial Public Class frmMT0322
-    Inherits System.Windows.Forms.Form
-
-End Class
