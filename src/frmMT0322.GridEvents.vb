@@ -154,7 +154,7 @@ Partial Public Class frmMT0322
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub mrsSITZM_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) Handles mrsMEISAI.CellNotify
+    Private Sub mrsMEISAI_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) Handles mrsMEISAI.CellNotify
 
         ' Grid rows are 0-based but gudtMeisai is indexed from 1, so every access below uses ii +
         ' 1.
@@ -199,7 +199,7 @@ Partial Public Class frmMT0322
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub mrsSITZM_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
+    Private Sub mrsMEISAI_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
         ' A pending error flag is cleared whenever editing starts. It is set again only by the
         ' Validated handler.
         mblnFlgMrsNG = False
@@ -293,7 +293,7 @@ Partial Public Class frmMT0322
 
     End Sub
 
-    Private Sub mrsSITZM_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
+    Private Sub mrsMEISAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
 
         Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
 
@@ -556,7 +556,7 @@ Partial Public Class frmMT0322
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub mrsSITZM_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsMEISAI.LeaveCell
+    Private Sub mrsMEISAI_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsMEISAI.LeaveCell
         Dim intRow As Integer
         Dim intRtn As Integer
         Dim blnFlg_Erase As Boolean
@@ -591,7 +591,7 @@ Partial Public Class frmMT0322
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub mrsSITZM_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
+    Private Sub mrsMEISAI_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
         ' The Validated handler always runs the check in clear mode.
         Dim blnFlg_Erase As Boolean = True
 

@@ -305,7 +305,7 @@ Public Class rptSITZ
     ''' Runs once before any data is read. The group settings made here apply to every run, whatever
     ''' the rpx file says.
     ''' </summary>
-    Private Sub rptMT0401_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.DataInitialize
+    Private Sub rptSITZ_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.DataInitialize
         ' Five nested groups: KUBN, TENPO, SIIRE_NM, DDATE, then DENP. The data must be sorted in
         ' that key order, or a group breaks again each time its key changes back.
         With Me.GroupHeader1
@@ -413,10 +413,10 @@ Public Class rptSITZ
     End Sub
 
     ''' <summary>
-    ''' Handles Format, despite its name. The title is picked from the KUBN value in the bound text
+    ''' The title is picked from the KUBN value in the bound text
     ''' box, so that box must already hold the group's value when Format fires.
     ''' </summary>
-    Private Sub GroupHeader1_BeforePrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader1.Format
+    Private Sub GroupHeader1_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader1.Format
         ' Codes 1 to 4, 11 and 12 have titles. Any other result of fncCheck_CInt gets the
         ' unknown-type title, so a new code needs its own Case here.
         Select Case fncCheck_CInt(txtKUBN.Text)

@@ -21,7 +21,7 @@ Public Class FormsTests
                                 frm.txtCM1.Text = "5"
                                 frm.AcceptButton.PerformClick()
                             End Sub)
-        fncCall("mrsSITZM_CellNotify", mfrm.mrsMEISAI, New MCellNotifyEventArgs With {.Name = CellNotifyEvents.ButtonClick})
+        fncCall("mrsMEISAI_CellNotify", mfrm.mrsMEISAI, New MCellNotifyEventArgs With {.Name = CellNotifyEvents.ButtonClick})
         Assert.Equal(5, gudtMeisai(1).intCM1)
     End Sub
 
