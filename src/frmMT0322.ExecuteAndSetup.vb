@@ -565,17 +565,17 @@ JUMP_END:
             .txtH_Denp.Tag = KeyCtrl.発注伝番
 
             ' Slots 2 to 12 of mctrlKey follow the same order as the KeyCtrl tags above.
-            .mctrlKey(2) = .cboKUBUN
-            .mctrlKey(3) = .chkItaku
-            .mctrlKey(4) = .chkPrint
-            .mctrlKey(5) = .txtTenpo
-            .mctrlKey(6) = .txtSiire
-            .mctrlKey(7) = .txtBiko
-            .mctrlKey(8) = .txtTanto
-            .mctrlKey(9) = .txtSDate
-            .mctrlKey(10) = .txtDDate
-            .mctrlKey(11) = .txtDenp
-            .mctrlKey(12) = .txtH_Denp
+            .mctrlKey(KeyCtrl.区分) = .cboKUBUN
+            .mctrlKey(KeyCtrl.委託仕入) = .chkItaku
+            .mctrlKey(KeyCtrl.伝票印刷) = .chkPrint
+            .mctrlKey(KeyCtrl.店舗) = .txtTenpo
+            .mctrlKey(KeyCtrl.仕入先) = .txtSiire
+            .mctrlKey(KeyCtrl.備考) = .txtBiko
+            .mctrlKey(KeyCtrl.担当者) = .txtTanto
+            .mctrlKey(KeyCtrl.処理日付) = .txtSDate
+            .mctrlKey(KeyCtrl.伝票日付) = .txtDDate
+            .mctrlKey(KeyCtrl.伝票番号) = .txtDenp
+            .mctrlKey(KeyCtrl.発注伝番) = .txtH_Denp
         End With
 
     End Sub

@@ -1,8 +1,8 @@
 Partial Public Class frmMT0322
     Inherits System.Windows.Forms.Form
 
-    Private mblnFkeyUse(24) As Boolean
-    Private mctrlKey(12) As System.Windows.Forms.Control
+    Private mblnFkeyUse(C_MAX_Fkey) As Boolean
+    Private mctrlKey(C_MAX_項目) As System.Windows.Forms.Control
     Private mint総合計額 As Integer = 0
     Private mblnModeASP As Boolean = False
     Private mobjComboBoxEditor_ALLCOLOR As New GrapeCity.Win.ElTabelle.Editors.ComboBoxEditor
@@ -245,7 +245,7 @@ Partial Public Class frmMT0322
 
         Dim i As Integer
         ' Only slots 1 to 24 are used, one per function key. Slot 0 is never read.
-        For i = 1 To 24
+        For i = 1 To C_MAX_Fkey
             CntFP.mcntFPintF_FUNC(i) = mblnFkeyUse(i)
         Next i
 
@@ -298,18 +298,18 @@ Partial Public Class frmMT0322
                 .lblTantoNM.BackColor = Color.FromArgb((CType(192, Integer)), (CType(255, Integer)), (CType(255, Integer)))
             End With
 
-            mblnFkeyUse(1) = True
-            mblnFkeyUse(3) = True
-            mblnFkeyUse(6) = True
-            mblnFkeyUse(7) = True
-            mblnFkeyUse(8) = True
-            mblnFkeyUse(9) = True
+            mblnFkeyUse(PF1) = True
+            mblnFkeyUse(PF3) = True
+            mblnFkeyUse(PF6) = True
+            mblnFkeyUse(PF7) = True
+            mblnFkeyUse(PF8) = True
+            mblnFkeyUse(PF9) = True
 
-            mblnFkeyUse(11) = True
-            mblnFkeyUse(12) = False
-            mblnFkeyUse(13) = True
-            mblnFkeyUse(17) = True
-            mblnFkeyUse(5) = False  '2013/12/12
+            mblnFkeyUse(PF11) = True
+            mblnFkeyUse(PF12) = False
+            mblnFkeyUse(PF13) = True
+            mblnFkeyUse(PF17) = True
+            mblnFkeyUse(PF5) = False  '2013/12/12
 
             subFkey_Function()
 
@@ -402,7 +402,7 @@ Partial Public Class frmMT0322
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
             mblnAction実行 = False
         Else
-            If intI = 1 Or intI = 3 Or intI = 13 Then
+            If intI = PF1 Or intI = PF3 Or intI = PF13 Then
 
                 ' NnsExitCheckSh is set on the NnsTextBox type, so it covers every NnsTextBox on
                 ' the form. It is switched off for F1, F3 and F13 and back on when the mouse key
@@ -412,7 +412,7 @@ Partial Public Class frmMT0322
                 mblnChk_Cancel = True
                 'Shift押下時・・・
                 'かどうかの判断
-                If intI = 12 Then
+                If intI = PF12 Then
                     mblnAction実行 = True
                 End If
             End If
@@ -423,20 +423,20 @@ Partial Public Class frmMT0322
 
         Select Case e
 
-            Case 1    '1:F1   =終了
+            Case PF1    '1:F1   =終了
 
                 Me.Close()
 
-            Case 3    'F3
+            Case PF3    'F3
 
                 sub画面初期化(False)
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
                 subSetFocus_KeyControl()
 
-            Case 5   'F5
+            Case PF5   'F5
 
-            Case 6    'F6  新規　
+            Case PF6    'F6  新規　
 
                 subInit_KeyControl(True)
 
@@ -446,13 +446,13 @@ Partial Public Class frmMT0322
 
                 txtDenp.Text = ""
 
-                mblnFkeyUse(11) = True
+                mblnFkeyUse(PF11) = True
 
                 subFkey_Function()
 
                 subSetFocus_KeyControl()
 
-            Case 7    'F7 変更　
+            Case PF7    'F7 変更　
 
                 Dim frmPassW As FrmPassWard.frmPassW = Nothing
                 If 0 < gintIni伝票変更Pass Then
@@ -468,7 +468,7 @@ Partial Public Class frmMT0322
 
                     sub処理区分画面設定(genmMode)
 
-                    mblnFkeyUse(11) = True
+                    mblnFkeyUse(PF11) = True
 
                     subFkey_Function()
 
@@ -476,7 +476,7 @@ Partial Public Class frmMT0322
 
                 End If
 
-            Case 8    '8: F8 削除　
+            Case PF8    '8: F8 削除　
 
                 Dim frmPassW As FrmPassWard.frmPassW = Nothing
                 If 0 < gintIni伝票削除Pass Then
@@ -492,7 +492,7 @@ Partial Public Class frmMT0322
 
                     sub処理区分画面設定(genmMode)
 
-                    mblnFkeyUse(11) = True
+                    mblnFkeyUse(PF11) = True
 
                     subFkey_Function()
 
@@ -500,7 +500,7 @@ Partial Public Class frmMT0322
 
                 End If
 
-            Case 9    '9: F9 印刷    
+            Case PF9    '9: F9 印刷    
 
                 '印刷は必要な場合別に行なう・・・・
                 Dim sqlWhere As String
@@ -541,7 +541,7 @@ Partial Public Class frmMT0322
                 CntFP.cntsubFP_Disp(5)
                 subSetFocus_KeyControl()
 
-            Case 11    '11: F11　伝票検索
+            Case PF11    '11: F11　伝票検索
                 Dim intDenNo As Integer
                 If fnc検索_FrmDENP_GET(genmMode, intDenNo) Then
 
@@ -567,11 +567,11 @@ Partial Public Class frmMT0322
                     End If
                 End If
 
-            Case 12    'F12
+            Case PF12    'F12
 
                 ' F12 is turned off before running so it cannot be pressed twice. It is turned on
                 ' again only on failure. On success, sub画面初期化(False) leaves it off.
-                mblnFkeyUse(12) = False
+                mblnFkeyUse(PF12) = False
 
                 subFkey_Function()
 
@@ -598,13 +598,13 @@ Partial Public Class frmMT0322
                     subSetFocus_KeyControl()
 
                 Else
-                    mblnFkeyUse(12) = True
+                    mblnFkeyUse(PF12) = True
                     subFkey_Function()
                 End If
 
                 mblnAction実行 = False
 
-            Case 13    'F13  条件指定
+            Case PF13    'F13  条件指定
 
                 'Enter時にSetされる・・・
                 mblnChk_Cancel = False
@@ -614,7 +614,7 @@ Partial Public Class frmMT0322
                 CntFP.cntsubFP_Disp(1)
                 subSetFocus_KeyControl()
 
-            Case 15    'F15 RePrint設定
+            Case PF15    'F15 RePrint設定
                 Dim Result As DialogResult
                 Result = MessageBox.Show("伝票印刷対象となっているデータを" & vbCrLf & _
                 "　　印刷対象外に変更します。よろしいですか？", "確認", _
@@ -633,7 +633,7 @@ Partial Public Class frmMT0322
                 End If
                 CntFP.cntsubFP_Disp(1)
 
-            Case 17    'F17
+            Case PF17    'F17
                 Dim frmSet As New frmMT0322_設定
                 frmSet.ShowDialog()
                 If frmSet.DialogResult = Windows.Forms.DialogResult.Yes Then
@@ -656,8 +656,8 @@ Partial Public Class frmMT0322
                 CntFP.cntsubFP_Disp(1)
                 subSetFocus_KeyControl()
 
-            Case 24    'F24
-                mblnFkeyUse(12) = True
+            Case PF24    'F24
+                mblnFkeyUse(PF12) = True
                 subFkey_Function()
 
         End Select
@@ -678,17 +678,17 @@ Partial Public Class frmMT0322
 
         ' gudt項目 slots 2 to 12 map to these XML fields in order. A new item needs matching entries
         ' here and where the XML is read.
-        mXml画面定義.Xml区分 = fncMake1Line(gudt項目(2))
-        mXml画面定義.Xml委託仕入 = fncMake1Line(gudt項目(3))
-        mXml画面定義.Xml伝票印刷 = fncMake1Line(gudt項目(4))
-        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(5))
-        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(6))
-        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(7))
-        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(8))
-        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(9))
-        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(10))
-        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(11))
-        mXml画面定義.Xml発注伝番 = fncMake1Line(gudt項目(12))
+        mXml画面定義.Xml区分 = fncMake1Line(gudt項目(KeyCtrl.区分))
+        mXml画面定義.Xml委託仕入 = fncMake1Line(gudt項目(KeyCtrl.委託仕入))
+        mXml画面定義.Xml伝票印刷 = fncMake1Line(gudt項目(KeyCtrl.伝票印刷))
+        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(KeyCtrl.店舗))
+        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(KeyCtrl.仕入先))
+        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(KeyCtrl.備考))
+        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(KeyCtrl.担当者))
+        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(KeyCtrl.処理日付))
+        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(KeyCtrl.伝票日付))
+        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(KeyCtrl.伝票番号))
+        mXml画面定義.Xml発注伝番 = fncMake1Line(gudt項目(KeyCtrl.発注伝番))
 
         xsn.Serialize(stwW, mXml画面定義)
 

@@ -69,27 +69,27 @@ Partial Public Class frmMT0322
 
             Dim strSpl As String = ","      '区切り文字
             sTAB = Split(mXml画面定義.Xml区分, strSpl)
-            Call sub各項目定義変換処理(sTAB, 2)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.区分)
             sTAB = Split(mXml画面定義.Xml委託仕入, strSpl)
-            Call sub各項目定義変換処理(sTAB, 3)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.委託仕入)
             sTAB = Split(mXml画面定義.Xml伝票印刷, strSpl)
-            Call sub各項目定義変換処理(sTAB, 4)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.伝票印刷)
             sTAB = Split(mXml画面定義.Xml店舗, strSpl)
-            Call sub各項目定義変換処理(sTAB, 5)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.店舗)
             sTAB = Split(mXml画面定義.Xml仕入先, strSpl)
-            Call sub各項目定義変換処理(sTAB, 6)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.仕入先)
             sTAB = Split(mXml画面定義.Xml備考, strSpl)
-            Call sub各項目定義変換処理(sTAB, 7)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.備考)
             sTAB = Split(mXml画面定義.Xml担当者, strSpl)
-            Call sub各項目定義変換処理(sTAB, 8)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.担当者)
             sTAB = Split(mXml画面定義.Xml処理日付, strSpl)
-            Call sub各項目定義変換処理(sTAB, 9)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.処理日付)
             sTAB = Split(mXml画面定義.Xml伝票日付, strSpl)
-            Call sub各項目定義変換処理(sTAB, 10)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.伝票日付)
             sTAB = Split(mXml画面定義.Xml伝票番号, strSpl)
-            Call sub各項目定義変換処理(sTAB, 11)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.伝票番号)
             sTAB = Split(mXml画面定義.Xml発注伝番, strSpl)
-            Call sub各項目定義変換処理(sTAB, 12)
+            Call sub各項目定義変換処理(sTAB, KeyCtrl.発注伝番)
 
         End With
 
@@ -127,17 +127,17 @@ Partial Public Class frmMT0322
         '=========================================================  対象　Lvel=2
         With Me
 
-            Call subSet画面項目属性(2, .lbl区分, .cboKUBUN)
-            Call subSet画面項目属性(3, Nothing, .chkItaku)
-            Call subSet画面項目属性(4, Nothing, .chkPrint)
-            Call subSet画面項目属性(5, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-            Call subSet画面項目属性(6, .lblSiireCD, .txtSiire, .lblSiireNM)
-            Call subSet画面項目属性(7, .lblBiko, .txtBiko)
-            Call subSet画面項目属性(8, .lblTantoCD, .txtTanto, .lblTantoNM)
-            Call subSet画面項目属性(9, .lblSDate, .txtSDate)
-            Call subSet画面項目属性(10, .lblDDate, .txtDDate)
-            Call subSet画面項目属性(11, .lblDenp, .txtDenp)
-            Call subSet画面項目属性(12, .lblH_Denp, .txtH_Denp)
+            Call subSet画面項目属性(KeyCtrl.区分, .lbl区分, .cboKUBUN)
+            Call subSet画面項目属性(KeyCtrl.委託仕入, Nothing, .chkItaku)
+            Call subSet画面項目属性(KeyCtrl.伝票印刷, Nothing, .chkPrint)
+            Call subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+            Call subSet画面項目属性(KeyCtrl.仕入先, .lblSiireCD, .txtSiire, .lblSiireNM)
+            Call subSet画面項目属性(KeyCtrl.備考, .lblBiko, .txtBiko)
+            Call subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+            Call subSet画面項目属性(KeyCtrl.処理日付, .lblSDate, .txtSDate)
+            Call subSet画面項目属性(KeyCtrl.伝票日付, .lblDDate, .txtDDate)
+            Call subSet画面項目属性(KeyCtrl.伝票番号, .lblDenp, .txtDenp)
+            Call subSet画面項目属性(KeyCtrl.発注伝番, .lblH_Denp, .txtH_Denp)
         End With
 
     End Sub
@@ -176,7 +176,7 @@ Partial Public Class frmMT0322
                 lblコメント.Visible = True
             End If
             ' The supplier field also shows the tax-inclusive label next to it.
-            If intI = 6 Then
+            If intI = KeyCtrl.仕入先 Then
                 lblSOUGAKU.Visible = True
             End If
 
@@ -513,30 +513,30 @@ Partial Public Class frmMT0322
     Private Sub subInit_KeyControl(ByVal bln初期化 As Boolean)
         Dim intI As Integer
 
-        For intI = 2 To 12
+        For intI = KeyCtrl.区分 To C_MAX_項目
             'コントロールの初期値
             If gudt項目(intI).intInit > 0 Or bln初期化 = True Then
                 'コントロールの値　セット
                 mblnChk_Cancel = True
                 Select Case intI
 
-                    Case Is = 2              '区分　ComboBox1
+                    Case Is = KeyCtrl.区分              '区分　ComboBox1
 
                         ' strNewSet must be a number within the combo's item range. An empty
                         ' or non-numeric value makes CInt throw.
                         cboKUBUN.SelectedIndex = CInt(gudt項目(intI).strNewSet)
 
-                    Case Is = 3              '委託　CheckBox1
+                    Case Is = KeyCtrl.委託仕入              '委託　CheckBox1
 
                         ' CBool accepts "True"/"False" or numeric text, where "0" is False and
                         ' any other number is True.
                         Me.chkItaku.Checked = CBool(gudt項目(intI).strNewSet)
 
-                    Case Is = 4               '伝票印刷　CheckBox2
+                    Case Is = KeyCtrl.伝票印刷               '伝票印刷　CheckBox2
 
                         Me.chkPrint.Checked = CBool(gudt項目(intI).strNewSet)
 
-                    Case Is = 5              '店舗　NnsTextBox1(.TextBox1)
+                    Case Is = KeyCtrl.店舗              '店舗　NnsTextBox1(.TextBox1)
 
                         ' 99999 is the value meaning no processing store is set.
                         If gintIni処理店舗 <> 99999 Then
@@ -551,19 +551,19 @@ Partial Public Class frmMT0322
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)        '　初期値の表示
                         End If
 
-                    Case Is = 6               '仕入先　NnsTextBox2(.TextBox2)
+                    Case Is = KeyCtrl.仕入先               '仕入先　NnsTextBox2(.TextBox2)
 
                         mctrlKey(intI).Text = gudt項目(intI).strNewSet
                         lblSiireNM.Text = ""        '　名称クリア
                         lblSOUGAKU.Text = ""
 
-                    Case Is = 8             '担当者　NnsTextBox4(.TextBox3)
+                    Case Is = KeyCtrl.担当者             '担当者　NnsTextBox4(.TextBox3)
 
                         mctrlKey(intI).Text = glngIni担当者.ToString
 
                         Me.lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)        '　初期値の表示
 
-                    Case Is = 9, 10             '　処理日付・伝票日付
+                    Case Is = KeyCtrl.処理日付, KeyCtrl.伝票日付             '　処理日付・伝票日付
 
                         ' A default of 0 leaves the date blank. Any other number fills in
                         ' today's date as yyyy/MM/dd.
@@ -591,7 +591,7 @@ Partial Public Class frmMT0322
         '        prm :　制御コントロール値（.intNo 1-)
         Dim intI As Integer
         mblnChk_Cancel = True
-        For intI = 2 To 12     '    全検索
+        For intI = KeyCtrl.区分 To C_MAX_項目     '    全検索
             ' The first slot from 2 upward with intFocus > 0 gets focus. If that control is
             ' disabled, the supplier field (slot 6) gets focus instead.
             If gudt項目(intI).intFocus > 0 Then
@@ -599,14 +599,14 @@ Partial Public Class frmMT0322
                     mctrlKey(intI).Focus()
                 Else
                     '        他の対象項目
-                    mctrlKey(6).Focus()
+                    mctrlKey(KeyCtrl.仕入先).Focus()
                 End If
                 mblnChk_Cancel = False
                 Exit Sub
             End If
         Next intI
         ' If no slot asks for focus, the slip type combo (slot 2) is used.
-        mctrlKey(2).Focus()             '該当項目なしの場合　初期コントロールへ
+        mctrlKey(KeyCtrl.区分).Focus()             '該当項目なしの場合　初期コントロールへ
         mblnChk_Cancel = False
     End Sub
     '        ヘッダーコントロール必須項目チェック　未入力項目の名称を表示して最初に抜けたコントロールへフォーカスを戻す（True)
@@ -616,24 +616,24 @@ Partial Public Class frmMT0322
 
         ' Slots 5 to 12 are checked in order, except 7 (remarks), which may be blank. The
         ' first blank one stops the loop.
-        For intI = 5 To 12                 '必須項目
-            If intI <> 7 Then
+        For intI = KeyCtrl.店舗 To C_MAX_項目                 '必須項目
+            If intI <> KeyCtrl.備考 Then
                 If mctrlKey(intI).Text = "" Then
                     Select Case intI                     'エラー名称部分は選択のこと
 
-                        Case Is = 5                       '店舗
+                        Case Is = KeyCtrl.店舗                       '店舗
                             strNM = "店舗番号の入力がありません"
-                        Case Is = 6                       '仕入先
+                        Case Is = KeyCtrl.仕入先                       '仕入先
                             strNM = "仕入先の入力がありません"
-                        Case Is = 8                       '担当者
+                        Case Is = KeyCtrl.担当者                       '担当者
                             strNM = "担当者の入力がありません"
-                        Case Is = 9                       '処理日
+                        Case Is = KeyCtrl.処理日付                       '処理日
                             strNM = "処理日の入力がありません"
-                        Case Is = 10                      '伝票日付
+                        Case Is = KeyCtrl.伝票日付                      '伝票日付
                             strNM = "伝票日付の入力がありません"
-                        Case Is = 11                     '伝票番号
+                        Case Is = KeyCtrl.伝票番号                     '伝票番号
                             strNM = "伝票番号の入力がありません"
-                        Case 7                  '
+                        Case KeyCtrl.備考                  '
 
                     End Select
 
@@ -656,13 +656,13 @@ Partial Public Class frmMT0322
         '店舗コードに　未登録は登録有りへ
         If "未登録" = fncGetNM_MyTable(gdtbTENPO, CInt(Me.txtTenpo.Text)) Then
             strNM = "店舗番号の登録がありません"
-            intI = 5
+            intI = KeyCtrl.店舗
         End If
         If strNM = "" Then
             '仕入先コードに　未登録は登録有りへ
             If "未登録" = fncGetNM_MyTable(gdtbSIIRE, CInt(Me.txtSiire.Text)) Then
                 strNM = "仕入先の登録がありません"
-                intI = 6
+                intI = KeyCtrl.仕入先
             End If
         End If
         ' This check runs even when a store error is already set, and then replaces it. With
@@ -670,7 +670,7 @@ Partial Public Class frmMT0322
         If gintJan1Type = 1 Then                 '   1=３桁指定生時は
             If Val(txtSiire.Text) > 999 Then
                 strNM = "仕入先は ３桁 までです"
-                intI = 6
+                intI = KeyCtrl.仕入先
             End If
         End If
 
@@ -678,7 +678,7 @@ Partial Public Class frmMT0322
             '担当者コードに　未登録は登録有りへ
             If "未登録" = fncGetNM_MyTable(gdtbTANTO, CInt(Me.txtTanto.Text)) Then
                 strNM = "担当者番号の登録がありません"
-                intI = 8
+                intI = KeyCtrl.担当者
             End If
         End If
 
@@ -692,7 +692,7 @@ Partial Public Class frmMT0322
             Return False
         End If
         ''    伝票番号チェック
-        If CInt(mctrlKey(11).Text.Trim) = 0 Then
+        If CInt(mctrlKey(KeyCtrl.伝票番号).Text.Trim) = 0 Then
             Return False
         Else
 

@@ -187,7 +187,7 @@ Partial Public Class frmMT0322
             If gintMAX仕入伝票行 <= intRow Then
                 strMsg = "登録は最大 " & CStr(gintMAX仕入伝票行) & "行までです。  追加出来ません。"
                 MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                mrsMEISAI.KeyAction(CType(14, GrapeCity.Win.ElTabelle.MKeyAction))
+                mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.ShiftTab)
                 Exit For
             End If
 
@@ -418,7 +418,7 @@ Partial Public Class frmMT0322
 
             CntFP.mcntFPstrMsg = " F12実行で、この伝票を削除します。"
             CntFP.cntsubFP_Disp(5)
-            CntFP.cntsubFP_Focus(12)
+            CntFP.cntsubFP_Focus(PF12)
         End If
 
     End Sub

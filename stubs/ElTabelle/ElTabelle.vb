@@ -10,7 +10,6 @@ Namespace Global.GrapeCity.Win.ElTabelle
         EditMode
         [ReadOnly]
     End Enum
-    ' 14 = ShiftTab (frmMT0322.10.vb の CType(14, MKeyAction))
     Public Enum MKeyAction
         SelectNextRow = 1
         MoveRight

@@ -45,7 +45,7 @@ Namespace Global.NnsTextBox
         End Sub
 
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
-            If e.KeyChar = ChrW(13) Then e.Handled = True '単一行の Enter 音を止める
+            If e.KeyChar = ControlChars.Cr Then e.Handled = True '単一行の Enter 音を止める
             MyBase.OnKeyPress(e)
         End Sub
 
