@@ -454,17 +454,17 @@ Partial Public Class frmMT0322
         Dim intDENDATE As Integer '2014/05/28
         ' Sales amounts take their date from txtSDate, while purchase amounts use txtDDate.
         intDENDATE = fncCheck_CInt(txtSDate.Text)
-        Dim decUKIN As Decimal '2014/04/28
+        Dim decUKINS As Decimal '2014/04/28
         Dim strMsg As String
         gudtMeisai(intMRow + 1).decUKIN = decUKINN
         Select Case gudtMeisai(intMRow + 1).intTAXKUBN
             ' Classes 0 and 1 both calculate the tax-included sales amount from the entered
             ' amount.
             Case 0, 1 '内税　　10円    売上金額から売上計算:発生する   
-                decUKIN = modMyTool.fncGet税込額(gudtMeisai(intMRow + 1).decUKIN, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
+                decUKINS = modMyTool.fncGet税込額(gudtMeisai(intMRow + 1).decUKIN, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
                 GoTo L10
             Case 2  '非課税
-                decUKIN = decUKINN
+                decUKINS = decUKINN
                 GoTo L10
             Case Else   'エラー
                 strMsg = "税区分データが不正です。  TAXKUBN = " & gudtMeisai(intMRow + 1).intTAXKUBN.ToString
@@ -477,11 +477,11 @@ L10:
         ' gintCheck差額 or more, e.g. 1,100 entered against 1,080 calculated with a threshold of 10.
         ' A threshold of zero turns the check off.
         If gudtMeisai(intMRow + 1).decUKINS = 0 Then
-            gudtMeisai(intMRow + 1).decUKINS = decUKIN
+            gudtMeisai(intMRow + 1).decUKINS = decUKINS
         Else
             If gintCheck差額 > 0 Then '確認差額が設定されている場合のみチェックする
-                If Math.Abs(gudtMeisai(intMRow + 1).decUKINS - decUKIN) >= gintCheck差額 Then
-                    strMsg = "計算上の税込金額は  " & decUKIN.ToString("#,##0") & "  です。" & vbCrLf & "　　　　ご確認ください。"
+                If Math.Abs(gudtMeisai(intMRow + 1).decUKINS - decUKINS) >= gintCheck差額 Then
+                    strMsg = "計算上の税込金額は  " & decUKINS.ToString("#,##0") & "  です。" & vbCrLf & "　　　　ご確認ください。"
                     MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
@@ -492,15 +492,15 @@ L10:
     Private Sub subCell_UKINS(ByVal intMRow As Integer, ByVal decUKINN As Decimal)
         Dim intDENDATE As Integer '2014/04/28
         intDENDATE = fncCheck_CInt(txtSDate.Text)
-        Dim decUKINS As Decimal '2014/04/28
+        Dim decUKIN As Decimal '2014/04/28
         Dim strMsg As String
         gudtMeisai(intMRow + 1).decUKINS = decUKINN
         Select Case gudtMeisai(intMRow + 1).intTAXKUBN
             Case 0, 1 ' 売上計算:発生する   
-                decUKINS = modMyTool.fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
+                decUKIN = modMyTool.fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
                 GoTo L10
             Case 2  '非課税
-                decUKINS = decUKINN
+                decUKIN = decUKINN
                 GoTo L10
             Case Else   'エラー
                 strMsg = "税区分データが不正です。  TAXKUBN = " & gudtMeisai(intMRow + 1).intTAXKUBN.ToString
@@ -511,11 +511,11 @@ L10:
         ' The same rule applies in the other direction. The tax-excluded amount is filled only
         ' when it is zero; otherwise it is compared with the calculation.
         If gudtMeisai(intMRow + 1).decUKIN = 0 Then
-            gudtMeisai(intMRow + 1).decUKIN = decUKINS
+            gudtMeisai(intMRow + 1).decUKIN = decUKIN
         Else
             If gintCheck差額 > 0 Then '確認差額が設定されている場合のみチェックする
-                If Math.Abs(gudtMeisai(intMRow + 1).decUKIN - decUKINS) >= gintCheck差額 Then
-                    strMsg = "計算上の税抜金額は  " & decUKINS.ToString("#,##0") & "  です。" & vbCrLf & "　　　　ご確認ください。"
+                If Math.Abs(gudtMeisai(intMRow + 1).decUKIN - decUKIN) >= gintCheck差額 Then
+                    strMsg = "計算上の税抜金額は  " & decUKIN.ToString("#,##0") & "  です。" & vbCrLf & "　　　　ご確認ください。"
                     MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If

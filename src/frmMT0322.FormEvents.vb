@@ -503,7 +503,7 @@ Partial Public Class frmMT0322
             Case PF9    '9: F9 印刷    
 
                 '印刷は必要な場合別に行なう・・・・
-                Dim sqlWhere As String
+                Dim strSQL As String
                 Dim intIndex As Integer = cboKUBUN.SelectedIndex + 1
 
                 If 2 < intIndex Then intIndex = intIndex + 8
@@ -512,7 +512,7 @@ Partial Public Class frmMT0322
                 If genmMode = 処理Mode.新規 Then
                     ' New mode prints by store. The other modes need slip rows already shown in
                     ' the grid.
-                    sqlWhere = fncMakePrintSQL(fncCheck_CInt(txtTenpo.Text))
+                    strSQL = fncMakePrintSQL(fncCheck_CInt(txtTenpo.Text))
                 ElseIf mrsMEISAI.MaxMRows < 1 Then
                     Dim strWork As String
                     strWork = "印刷する伝票データを検索、選択し、 表示してから行います。"
@@ -520,13 +520,13 @@ Partial Public Class frmMT0322
                     Exit Sub
                 Else
                     'SQL文字列作成処理・・・
-                    sqlWhere = fncMakeNowSQL()
+                    strSQL = fncMakeNowSQL()
                 End If
 
                 'プリンターの存在チェックは起動時に行っているので行わない・・・
                 Me.Cursor = Cursors.WaitCursor
                 ' The printed flag is set only when fncPrint returns True.
-                If fncPrint(CntFP, sqlWhere) Then
+                If fncPrint(CntFP, strSQL) Then
                     Me.Refresh()
                     '印刷済フラグを立てる処理・・・（伝票発行済フラグ）
                     fncUpdatePrintFlg(CntFP)
@@ -542,13 +542,13 @@ Partial Public Class frmMT0322
                 subSetFocus_KeyControl()
 
             Case PF11    '11: F11　伝票検索
-                Dim intDenNo As Integer
-                If fnc検索_FrmDENP_GET(genmMode, intDenNo) Then
+                Dim intS_DATE As Integer
+                If fnc検索_FrmDENP_GET(genmMode, intS_DATE) Then
 
                     If genmMode = 処理Mode.新規 Then
                         'Key項目をセットし、必用なDataを取得し、表示する・・・
 
-                        If fncGet_1発注伝票(intDenNo) Then
+                        If fncGet_1発注伝票(intS_DATE) Then
 
                             subDisp_1発注伝票()
 

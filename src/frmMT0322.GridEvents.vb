@@ -396,7 +396,7 @@ Partial Public Class frmMT0322
                 Case "HINBAN"
                     Dim strSQL As String
                     Dim dtTmp As DataTable
-                    Dim alngCdList As Long
+                    Dim lngJAN As Long
                     Dim lngBrandCD As Integer
                     Dim lngSelIndex As Integer
 
@@ -413,29 +413,29 @@ Partial Public Class frmMT0322
 
                     strSQL = MakeSQLJanList(strHinban, lngBrandCD)
                     dtTmp = New DataTable
-                    alngCdList = 0
+                    lngJAN = 0
                     intDispRow = gobjHACY.FncSQL_DataTable_EXEC(strSQL, dtTmp)
                     ' With exactly one match, that code is used without asking. With several, the
                     ' user picks from a list. With none, nothing is set and focus goes to BUMON.
                     If intDispRow = 1 Then
-                        alngCdList = CLng(dtTmp.Rows(0)("JAN"))
+                        lngJAN = CLng(dtTmp.Rows(0)("JAN"))
                     Else
                         If intDispRow > 1 Then
                             Dim 新ＣＤSel As New frmJanList(strHinban, dtTmp)
                             新ＣＤSel.ShowDialog()
                             Me.Refresh()
                             If 0 < 新ＣＤSel.glngSelectedJan Then
-                                alngCdList = 新ＣＤSel.glngSelectedJan
+                                lngJAN = 新ＣＤSel.glngSelectedJan
                             End If
                         End If
                     End If
 
                     mstrNextFocus = "BUMON"
 
-                    If 0 < alngCdList Then
-                        mrsMEISAI.Item(lngSelIndex, "JAN").Value = alngCdList
+                    If 0 < lngJAN Then
+                        mrsMEISAI.Item(lngSelIndex, "JAN").Value = lngJAN
 
-                        Dim strChk As String = fncCell_JAN(lngSelIndex, alngCdList)
+                        Dim strChk As String = fncCell_JAN(lngSelIndex, lngJAN)
                         ' A supplier mismatch leaves without any further message from this method.
                         If strChk = gstrMsg仕入先不一致 Then
                             Exit Function

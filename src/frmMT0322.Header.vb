@@ -145,7 +145,7 @@ Partial Public Class frmMT0322
     ''' <creation>2014/06/28</creation>
     ''' <remarks>   画面項目定義の設定事項を反映させる</remarks>
     Private Sub subSet画面項目属性(ByVal intI As Integer, ByVal lbl項目名 As Label _
-                                                , ByVal NnsTxt As Control _
+                                                , ByVal ctl項目 As Control _
                                                 , Optional ByVal lblコメント As Label = Nothing)
 
         Dim intK As Integer
@@ -154,7 +154,7 @@ Partial Public Class frmMT0322
         ' Every control starts hidden, and only fields with a level above 0 are shown. A level
         ' of 0 in the XML hides the field.
         If lbl項目名 IsNot Nothing Then lbl項目名.Visible = False
-        NnsTxt.Visible = False              'Visible = False　(初期値）
+        ctl項目.Visible = False              'Visible = False　(初期値）
         If lblコメント IsNot Nothing Then lblコメント.Visible = False
 
         '=============================================　Lvel>0のデータセットをプロパティセット
@@ -162,15 +162,15 @@ Partial Public Class frmMT0322
         If gudt項目(intK).intLevel > 0 Then
 
             If lbl項目名 IsNot Nothing Then lbl項目名.Visible = True
-            NnsTxt.Visible = True
+            ctl項目.Visible = True
             '        ラベルテキスト
             If lbl項目名 IsNot Nothing Then
                 lbl項目名.Text = Trim(gudt項目(intK).strName)
             End If
             '        タブオーダー指定        カーソル移動順
-            NnsTxt.TabIndex = gudt項目(intK).intIndex
+            ctl項目.TabIndex = gudt項目(intK).intIndex
             '        カーソル移動停止        TabStop
-            NnsTxt.TabStop = (gudt項目(intK).intTabStop <> 0)
+            ctl項目.TabStop = (gudt項目(intK).intTabStop <> 0)
 
             If lblコメント IsNot Nothing Then
                 lblコメント.Visible = True

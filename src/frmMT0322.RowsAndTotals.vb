@@ -432,7 +432,7 @@ Partial Public Class frmMT0322
         Dim lngLan2345 As Integer = 0
         Dim intTax As Integer = 0
         Dim intSouGoukei As Integer = 0
-        Dim intSUNSU As Integer = 0
+        Dim intUnsou As Integer = 0
 
         With Me
             ' Blank fields are written back as "0" so they convert and display as zero.
@@ -441,11 +441,11 @@ Partial Public Class frmMT0322
             If .txtTAX.Text = "" Then .txtTAX.Text = "0"
 
             lngLan2345 = fncCheck_CInt(.lblTDkei.Text)
-            intSUNSU = fncCheck_CInt(.txtUnsou.Text)
+            intUnsou = fncCheck_CInt(.txtUnsou.Text)
             intTax = fncCheck_CInt(.txtTAX.Text)
             ' The grand total is shown cost + tax + freight; for example, 12,000 + 1,200 + 500
             ' gives 13,700.
-            intSouGoukei = lngLan2345 + intTax + intSUNSU
+            intSouGoukei = lngLan2345 + intTax + intUnsou
 
             ' The total is shown only when gblnUse is True or the mode is not 新規. mint総合計額 is
             ' still updated.

@@ -347,14 +347,14 @@ Partial Public Class frmMT0322
 
     ''' <summary>
     ''' Unlike fncCheckSameHINBAN, this returns a 1-based array index, and only rows before
-    ''' intCneckGyo are searched.
+    ''' intCheckGyo are searched.
     ''' </summary>
     Private Function fncCheckSameHINBAN2(ByVal strHINBAN As String _
-                                        , ByVal intCneckGyo As Integer) As Integer
+                                        , ByVal intCheckGyo As Integer) As Integer
         '品番が同一であればチェック
         Dim intIndex As Integer
 
-        For intIndex = 1 To intCneckGyo - 1
+        For intIndex = 1 To intCheckGyo - 1
             With gudtMeisai(intIndex)
                 '新規品番でcheckGyoより前に存在した場合
                 If strHINBAN = .strHINBAN AndAlso
@@ -373,13 +373,13 @@ Partial Public Class frmMT0322
     ''' Returns the product code of an earlier undeleted row with the same HINBAN, colour name, size
     ''' name and all four prices, or -1 if none.
     ''' </summary>
-    Private Function fncGetJanCheckSameDataSITZ(ByVal intCneckIndex As Integer) As Long
+    Private Function fncGetJanCheckSameDataSITZ(ByVal intCheckIndex As Integer) As Long
         '品番が同一であればチェック
         Dim intIndex As Integer
         Dim udtTarget As clsSITZ.ClsSITZ.Data_M
 
-        udtTarget = gobjSITZ.mudtM(intCneckIndex)
-        For intIndex = 1 To intCneckIndex - 1
+        udtTarget = gobjSITZ.mudtM(intCheckIndex)
+        For intIndex = 1 To intCheckIndex - 1
             With gobjSITZ.mudtM(intIndex)
                 '新規品番でcheckGyoより前に存在した場合
                 If .strHINBAN = udtTarget.strHINBAN AndAlso _

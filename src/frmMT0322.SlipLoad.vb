@@ -425,10 +425,9 @@ Partial Public Class frmMT0322
 
 
     ''' <summary>
-    ''' The genmMode parameter hides the form-level mode inside this function. Returns True only
-    ''' when the dialog returns a selection that is not rejected below.
+    ''' Returns True only when the dialog returns a selection that is not rejected below.
     ''' </summary>
-    Private Function fnc検索_FrmDENP_GET(ByVal genmMode As 処理Mode _
+    Private Function fnc検索_FrmDENP_GET(ByVal enmMode As 処理Mode _
                                         , ByRef intS_DATE As Integer _
                                       ) As Boolean
 
@@ -446,7 +445,7 @@ Partial Public Class frmMT0322
             .mcnnMate = gobjCommDB.mcnnMate
 
             .gintInMode = 1                      ' 0:発注  1:仕入
-            .gintInDenpNo = IIf(genmMode = 処理Mode.新規, 33, 37)
+            .gintInDenpNo = IIf(enmMode = 処理Mode.新規, 33, 37)
             .gintInIKaisya = gintIni会社
             .gintIn区分 = intKubun
             .gintIn処理日付 = IIf(gintS_DateMode = 0, 0, fncCheck_CInt(txtSDate.Text))
@@ -464,7 +463,7 @@ Partial Public Class frmMT0322
 
             With mobjDENP_Get
 
-                If genmMode = 処理Mode.新規 Then
+                If enmMode = 処理Mode.新規 Then
                     If .gintOut区分 <> 1 Then
                         strMsg = "発注伝票からの処理は 仕入(区分01）のみです。" & vbCrLf
                         strMsg = strMsg & "この発注伝票は処理対象外です。"

@@ -32,7 +32,7 @@ Module modMT0322
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
         '20120308 改行-s
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -1163,7 +1163,7 @@ Module modMT0322
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     '20120308 追加-s
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String

@@ -130,10 +130,10 @@ Public MustInherit Class FormTest
     End Sub
 
     ''' <summary>
-    ''' When a dialog of type T opens, subAnswer answers it (it is closed when that fails); when none opens within
+    ''' When a dialog of type T opens, actAnswer answers it (it is closed when that fails); when none opens within
     ''' 5 seconds, every other window is closed.
     ''' </summary>
-    Protected Sub subAnswer(Of T As Form)(subAnswer As Action(Of T))
+    Protected Sub subAnswer(Of T As Form)(actAnswer As Action(Of T))
         Dim tmr As New Timer With {.Interval = 50}
         Dim dtmEnd As Date = Now.AddSeconds(5)
         AddHandler tmr.Tick, Sub()
@@ -141,7 +141,7 @@ Public MustInherit Class FormTest
                                      If TypeOf frm Is T AndAlso frm.Visible Then
                                          tmr.Stop()
                                          Try
-                                             subAnswer(CType(frm, T))
+                                             actAnswer(CType(frm, T))
                                          Catch
                                              frm.Close()
                                          End Try
