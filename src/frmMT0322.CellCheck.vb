@@ -31,7 +31,6 @@ Partial Public Class frmMT0322
     ''' <remarks></remarks>
     Private Function fncCheckSet_MrsValue(ByVal sender As Object, _
                     ByVal bln矢印key As Boolean) As Integer
-        Const subName As String = "fncCheckSet_MrsValue"
 
         Dim intMRow As Integer
         intMRow = mrsMEISAI.ActiveMRowIndex
@@ -50,9 +49,7 @@ Partial Public Class frmMT0322
             ReDim Preserve gudtIniValue(mrsMEISAI.MaxMRows + 5)
         End If
 
-        Dim strClmKey As String
-        strClmKey = mrsMEISAI.ActiveCellKey
-        Select Case strClmKey
+        Select Case mrsMEISAI.ActiveCellKey
             Case "JAN"
                 Dim intRtn As Integer
 
@@ -372,13 +369,13 @@ Partial Public Class frmMT0322
                 End If
             End If
 
-            gudtMeisai(intMRow + 1).intPBAISU = CInt(gobjBumon.mudtBUMON(0).mintPBAISU)
+            gudtMeisai(intMRow + 1).intPBAISU = gobjBumon.mudtBUMON(0).mintPBAISU
 
             intReturn = 0
-            If lblSOUGAKU.Text.Trim <> "" And CInt(gobjBumon.mudtBUMON(0).mintSIRTAX) <> 2 Then
+            If lblSOUGAKU.Text.Trim <> "" And gobjBumon.mudtBUMON(0).mintSIRTAX <> 2 Then
                 intTaxKubun = 1
             Else
-                intTaxKubun = CInt(gobjBumon.mudtBUMON(0).mintSIRTAX)
+                intTaxKubun = gobjBumon.mudtBUMON(0).mintSIRTAX
             End If
 
             With gudtMeisai(intMRow + 1)

@@ -102,7 +102,6 @@ Partial Public Class frmMT0322
     ' <備  考>
     '---------------------------------------------------------------------------
     Private Sub subTANTO_Get(ByVal blnCheck As Boolean)
-        Dim blnRC As Boolean
         Dim lngTanto As Long
 
         ' The error flag starts True. It is cleared only by subTANTO_OK, so every other path
@@ -119,9 +118,7 @@ Partial Public Class frmMT0322
         gobjTanto.mintKAISYA = gintIni会社
         gobjTanto.mlngCD = lngTanto
 
-        blnRC = gobjTanto.fncTANTO_Check
-
-        If blnRC = True Then
+        If gobjTanto.fncTANTO_Check = True Then
             ' blnCheck False skips the password. A stored password of 0 means none is required.
             If blnCheck = False Then
                 subTANTO_OK(lngTanto)
@@ -168,15 +165,13 @@ JUMP_END:
     ' <機能説明>  F12実行処理
     ' <備  考>  
     '---------------------------------------------------------------------------
-    Private Overloads Function fnc実行処理(ByVal enmMode As 処理Mode) As Boolean
+    Private Function fnc実行処理(ByVal enmMode As 処理Mode) As Boolean
         Dim blnRC As Boolean
         Dim dlgAns As DialogResult
-        Dim i As Integer
         Dim intERR As Integer
         Dim lngNewSEQ As Integer
         Dim udtKey As clsSITZ.ClsSITZ.Data_Key
         Dim strMsg As String = ""
-        Dim strTanto As String = ""
         Dim intGoukei As Integer
 
         ' A non-numeric or empty total is read through fncCheck_CInt before the comparison.
@@ -385,7 +380,7 @@ JUMP_END:
     ' <機能種別>  
     ' <備考>      
     '---------------------------------------------------------------------------
-    Private Overloads Sub subTAX_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTAX.Validated, txtUnsou.Validated
+    Private Sub subTAX_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTAX.Validated, txtUnsou.Validated
         ' Tax and freight changes recompute the totals when the field is left.
         subTotal_ALL()
     End Sub
@@ -447,7 +442,6 @@ JUMP_END:
     Private Sub SetLayoutFiles(ByVal strDirLabel As String, ByVal lst As List(Of String))
         Dim strFileName As String
         Dim objFileInfo As System.IO.FileInfo
-        Dim strBaseFileName As String
 
         ' A missing folder leaves the list unchanged.
         If My.Computer.FileSystem.DirectoryExists(strDirLabel) = False Then
@@ -458,8 +452,7 @@ JUMP_END:
             objFileInfo = My.Computer.FileSystem.GetFileInfo(strFileName)
             ' Only the file name is added, prefixed with two spaces and without its path.
             ' Sub-folders are not searched.
-            strBaseFileName = "  " & objFileInfo.Name
-            lst.Add(strBaseFileName)
+            lst.Add("  " & objFileInfo.Name)
         Next
     End Sub
 #End Region
@@ -689,7 +682,7 @@ JUMP_END:
         With mrsMEISAI
             cols(0) = Color.White
             ' The alternate row colour is RGB(192, 255, 255).
-            cols(1) = Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+            cols(1) = Color.FromArgb(192, 255, 255)
             .AlternateMRowColor = True           ' 背景色 = TRUEの時 有効
             .MRowColorPattern = cols
 

@@ -293,9 +293,9 @@ Partial Public Class frmMT0322
                 If .txtSDate.Enabled = False Then .txtSDate.Enabled = True
                 If .txtDDate.Enabled = False Then .txtDDate.Enabled = True
                 If .txtDenp.Enabled = False Then .txtDenp.Enabled = True
-                .lblTenpoNM.BackColor = Color.FromArgb((CType(192, Integer)), (CType(255, Integer)), (CType(255, Integer)))
-                .lblSiireNM.BackColor = Color.FromArgb((CType(192, Integer)), (CType(255, Integer)), (CType(255, Integer)))
-                .lblTantoNM.BackColor = Color.FromArgb((CType(192, Integer)), (CType(255, Integer)), (CType(255, Integer)))
+                .lblTenpoNM.BackColor = Color.FromArgb(192, 255, 255)
+                .lblSiireNM.BackColor = Color.FromArgb(192, 255, 255)
+                .lblTantoNM.BackColor = Color.FromArgb(192, 255, 255)
             End With
 
             mblnFkeyUse(PF1) = True
@@ -342,11 +342,7 @@ Partial Public Class frmMT0322
     End Sub
 
     Private Sub frmMT0322_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Dim atlp As Keys
-
-        atlp = e.KeyCode
-
-        Select Case atlp
+        Select Case e.KeyCode
 
             Case Keys.ShiftKey        'SHIFT
 
@@ -504,10 +500,6 @@ Partial Public Class frmMT0322
 
                 '印刷は必要な場合別に行なう・・・・
                 Dim strSQL As String
-                Dim intIndex As Integer = cboKUBUN.SelectedIndex + 1
-
-                If 2 < intIndex Then intIndex = intIndex + 8
-
                 '新規時の印刷SQL文字列作成処理・・・
                 If genmMode = 処理Mode.新規 Then
                     ' New mode prints by store. The other modes need slip rows already shown in

@@ -295,9 +295,7 @@ Partial Public Class frmMT0322
 
     Private Sub mrsMEISAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
 
-        Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
-
-        If intRow < 0 Then Exit Sub
+        If mrsMEISAI.ActiveMRowIndex < 0 Then Exit Sub
 
         ' The arrow keys are listed only so that they fall through without action. Only Home
         ' triggers a lookup.

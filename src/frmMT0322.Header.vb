@@ -98,24 +98,21 @@ Partial Public Class frmMT0322
     ''' <creation>2014/07/14</creation>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim inti番号 As Integer
-        inti番号 = intI
-
         ' Each setting line needs at least nine comma-separated parts (name, level, init,
         ' index, tab stop, focus, default, help text, second memo). Fewer parts throw here,
         ' and the Try in subXml_画面定義_Read turns that into the fatal settings error. For
         ' example, "店舗,1,1,3,1,0,,Enter the store,".
-        gudt項目(inti番号).strName = strData(0)
+        gudt項目(intI).strName = strData(0)
         ' With Option Strict Off these parts convert to Integer implicitly. A non-numeric part
         ' throws InvalidCastException, which ends the program the same way.
-        gudt項目(inti番号).intLevel = strData(1)
-        gudt項目(inti番号).intInit = strData(2)
-        gudt項目(inti番号).intIndex = strData(3)
-        gudt項目(inti番号).intTabStop = strData(4)
-        gudt項目(inti番号).intFocus = strData(5)
-        gudt項目(inti番号).strNewSet = strData(6).Trim
-        gudt項目(inti番号).strMemo1 = strData(7).Trim.TrimEnd
-        gudt項目(inti番号).strMemo2 = strData(8).TrimEnd
+        gudt項目(intI).intLevel = strData(1)
+        gudt項目(intI).intInit = strData(2)
+        gudt項目(intI).intIndex = strData(3)
+        gudt項目(intI).intTabStop = strData(4)
+        gudt項目(intI).intFocus = strData(5)
+        gudt項目(intI).strNewSet = strData(6).Trim
+        gudt項目(intI).strMemo1 = strData(7).Trim.TrimEnd
+        gudt項目(intI).strMemo2 = strData(8).TrimEnd
 
     End Sub
 
@@ -148,9 +145,6 @@ Partial Public Class frmMT0322
                                                 , ByVal ctl項目 As Control _
                                                 , Optional ByVal lblコメント As Label = Nothing)
 
-        Dim intK As Integer
-        intK = intI
-
         ' Every control starts hidden, and only fields with a level above 0 are shown. A level
         ' of 0 in the XML hides the field.
         If lbl項目名 IsNot Nothing Then lbl項目名.Visible = False
@@ -159,18 +153,18 @@ Partial Public Class frmMT0322
 
         '=============================================　Lvel>0のデータセットをプロパティセット
 
-        If gudt項目(intK).intLevel > 0 Then
+        If gudt項目(intI).intLevel > 0 Then
 
             If lbl項目名 IsNot Nothing Then lbl項目名.Visible = True
             ctl項目.Visible = True
             '        ラベルテキスト
             If lbl項目名 IsNot Nothing Then
-                lbl項目名.Text = Trim(gudt項目(intK).strName)
+                lbl項目名.Text = Trim(gudt項目(intI).strName)
             End If
             '        タブオーダー指定        カーソル移動順
-            ctl項目.TabIndex = gudt項目(intK).intIndex
+            ctl項目.TabIndex = gudt項目(intI).intIndex
             '        カーソル移動停止        TabStop
-            ctl項目.TabStop = (gudt項目(intK).intTabStop <> 0)
+            ctl項目.TabStop = (gudt項目(intI).intTabStop <> 0)
 
             If lblコメント IsNot Nothing Then
                 lblコメント.Visible = True

@@ -60,7 +60,6 @@ Partial Public Class frmMT0322
     Private Sub subToMeisaiFromObjHacy(ByVal objHACY As clsHACY.ClsHACY, _
                                  ByVal intReadMax As Integer)
 
-        Dim J As Integer = 0
         Dim intLoop As Integer = 0
 
         ' Preserve keeps rows already held. Rows run from 1 to intReadMax, with five spare slots

@@ -25,7 +25,6 @@ Partial Public Class frmMT0322
 
         Dim intIndex As Integer, ii As Integer
         Dim intRowCount As Integer = 0 '行数変更した数を返す
-        Dim intNo As Integer = 0
         Dim lst As New List(Of clsSITZ.ClsSITZ.Data_M)
         Dim intTENPO As Integer
 
@@ -275,7 +274,6 @@ Partial Public Class frmMT0322
     Private Sub subCheckUpdateMeisaiErr()
         Dim blnChk As Boolean
         Dim intIndex As Integer
-        Dim intI As Integer
         Dim intTENPO As Integer
 
         intTENPO = fncCheck_CInt(txtTenpo.Text)
@@ -308,9 +306,7 @@ Partial Public Class frmMT0322
                         blnChk = gobjBumon.fnc部門_get()       ' 部門マスターデータ取得SELECT
                         If blnChk = True Then
                             .intERR = 0
-                            intI = intIndex - 1
-
-                            mrsMEISAI.MRows(intI).BackColor = Color.GreenYellow
+                            mrsMEISAI.MRows(intIndex - 1).BackColor = Color.GreenYellow
                         End If
                     End If
                 End If

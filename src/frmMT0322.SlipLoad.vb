@@ -337,8 +337,6 @@ Partial Public Class frmMT0322
 
     Private Sub sub表示_1仕入伝票()
 
-        Dim strMsg As String = ""
-
         gintReadMax = gobjSITZ.mintM_Raed_Max
 
         ReDim gudtMeisai(gintReadMax + 5)

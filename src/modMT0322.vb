@@ -388,10 +388,9 @@ Module modMT0322
     Public Function fncAdd仕入バラ(ByVal udtM As clsSITZ.ClsSITZ.Data_M, ByRef lstBara As List(Of clsSITZ.ClsSITZ.Data_M), intTenpo As Integer) As Integer
         Dim blnRet As Boolean
         Dim i As Integer = 0
-        Dim j As Integer = 0
         Dim udtTmp As New clsSITZ.ClsSITZ.Data_M
         Dim intCNT As Integer
-        i = 0 : j = 0
+        i = 0
 
         With gobjSETMF
             .mintKaisya = gintIni会社
@@ -861,8 +860,8 @@ Module modMT0322
                 ' 47 and sequence 123 give 210054700123. A supplier above 999 widens this by one
                 ' digit.
                 gobj共通JAN.mlngInJAN = CLng(gintJan1Hedda.ToString("00") & _
-                                             CStr(strSIIRE) & _
-                                             CStr(intDDATE.ToString("00")) & _
+                                             strSIIRE & _
+                                             intDDATE.ToString("00") & _
                                              gobjCommDB.mintLabelSEQ_999.ToString("00000"))
 
             End If
@@ -894,7 +893,7 @@ Module modMT0322
         Dim Ex As Exception
 
         ' No store filter here, so a code used by any store of the company counts as taken.
-        strSQL &= String.Concat("select count(*) from SYOHN")
+        strSQL &= "select count(*) from SYOHN"
         strSQL &= String.Concat(" where KAISYA  = ", gintIni会社.ToString)
         strSQL &= String.Concat("   and CD = ", lngJan.ToString)
 
@@ -958,24 +957,24 @@ Module modMT0322
         Dim lngJAN As Long = 0
 
 
-        strSQL &= String.Concat(" select CD from SYOHN")
+        strSQL &= " select CD from SYOHN"
         strSQL &= String.Concat(" where KAISYA = ", gintIni会社.ToString)
         ' Unlike CheckJanExist, this search is limited to one store.
         strSQL &= String.Concat("   and TENPO = ", intTenpo.ToString)
         strSQL &= String.Concat("   and MAKER = ", udtM.intMAKER.ToString)
-        strSQL &= String.Concat("   and HINBAN = :HINBAN")
+        strSQL &= "   and HINBAN = :HINBAN"
         strSQL &= String.Concat("   and BUMON = ", udtM.intBUMON.ToString)
-        strSQL &= String.Concat("   and COLOR = :COLOR")
-        strSQL &= String.Concat("   and SSIZE = :SSIZE")
+        strSQL &= "   and COLOR = :COLOR"
+        strSQL &= "   and SSIZE = :SSIZE"
         ' Prices are compared as exact decimal literals, so a product matches only when all four
         ' prices are equal.
         strSQL &= String.Concat("   and UKIN = ", udtM.decUKIN.ToString)
         strSQL &= String.Concat("   and DKIN = ", udtM.decDKIN.ToString)
         strSQL &= String.Concat("   and UKINS = ", udtM.decUKINS.ToString)
         strSQL &= String.Concat("   and DKINS = ", udtM.decDKINS.ToString)
-        strSQL &= String.Concat("   and DELDATE = 0")
+        strSQL &= "   and DELDATE = 0"
         ' ROWNUM = 1 keeps one row. With several matches, which one comes back is not ordered.
-        strSQL &= String.Concat("   and ROWNUM = 1")
+        strSQL &= "   and ROWNUM = 1"
 
         Try
             With OraCmd
@@ -1308,11 +1307,11 @@ Module modMT0322
     Public gcolF変更 As Color = Color.FromArgb(255, 130, 0)
     Public gcolF削除 As Color = Color.FromArgb(255, 0, 130)
     Public gcolF印字 As Color = Color.FromArgb(0, 130, 255)
-    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(CType(CType(235, Byte), Integer), CType(CType(235, Byte), Integer), CType(CType(235, Byte), Integer))
-    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer))
-    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer))
-    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer))
-    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(235, 235, 235)
+    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(190, 255, 190)
+    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(255, 255, 190)
+    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(255, 190, 255)
+    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(190, 255, 255)
 #End Region
 
     ''' <summary>
