@@ -12,7 +12,7 @@ Public Class ControlTests
     Public Sub Shift_F12で使用可にしたF12は実行処理へ進む()
         'Shift+F12 = F24（実行表示）で F12 を使用可に
         subShiftKey(Keys.F12)
-        Assert.True(mfrm.CntFP.mcntFPintF_FUNC(12))
+        Assert.True(mfrm.CntFP.mcntFPintF_FUNC(PF12))
 
         '明細の無い伝票：実行処理のチェックで中止のメッセージ
         subKey(Keys.F12)

@@ -37,12 +37,12 @@ Public Class DialogTests
         TestEnv.Insert("SITZT", C_COLS & ", MEMO", 1, 1, 1, 1, 1, 6, 20250411, 20250411, 124, "別の伝票")
         TestEnv.Insert("SITZM", C_COLS & ", GYO, JAN, KOSU, NAME", 1, 1, 1, 1, 1, 5, 20250410, 20250409, 123, 1, 4901234567894, 2, "コットンシャツ")
         gintIni伝票変更Pass = 0
-        fncCall("CntFP_cntFkey_Down", 7)
+        fncCall("CntFP_cntFkey_Down", PF7)
         mfrm.txtTenpo.Text = "1"
         mfrm.txtSiire.Text = "1"
         Dim lstDenp As List(Of String) = Nothing
         subAnswer(Of frmDENP_GET.mFrmDENP_GET)(Sub(frm) lstDenp = fncPick(frm, 3, 123))
-        fncCall("CntFP_cntFkey_Down", 11)
+        fncCall("CntFP_cntFkey_Down", PF11)
         Assert.Equal(2, lstDenp.Count)
         Assert.Equal("123", mfrm.txtDenp.Text)
         Assert.Equal("選んだ伝票", mfrm.txtBiko.Text.Trim)
@@ -58,7 +58,7 @@ Public Class DialogTests
                                                     fncFind(Of TextBox)(frm).First.Text = strPass
                                                     frm.AcceptButton.PerformClick()
                                                 End Sub)
-            fncCall("CntFP_cntFkey_Down", 7)
+            fncCall("CntFP_cntFkey_Down", PF7)
             Assert.Equal(If(strPass = "999", 処理Mode.新規, 処理Mode.変更), genmMode)
         Next
     End Sub

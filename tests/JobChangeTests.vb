@@ -16,7 +16,7 @@ Public Class JobChangeTests
         subType(mfrm.mrsMEISAI, "2")
         mfrm.chkPrint.Checked = True
         mdlgMsgAnswer = DialogResult.No
-        mfrm.CntFP.cntFkey_Down_Chk(12)
+        mfrm.CntFP.cntFkey_Down_Chk(PF12)
         Assert.Equal({"1行目のタグ番号の入力がありません。 中止しますか？"}, mlstMsg)
         mlstMsg.Clear()
         mdlgMsgAnswer = DialogResult.Cancel
@@ -29,13 +29,13 @@ Public Class JobChangeTests
     Public Sub 変更_F7で読んだ伝票の数量を直すとF12で同じSEQのまま置き換わる()
         subSave(101)
         Dim lngSEQ As Long = CLng(TestEnv.Scalar("SELECT SEQ FROM SITZT WHERE DENP = :DENP", 101))
-        mfrm.CntFP.cntFkey_Down_Chk(7)
+        mfrm.CntFP.cntFkey_Down_Chk(PF7)
         subHead("101")
         Assert.Equal(4901234567894L, CLng(mfrm.mrsMEISAI.Item(0, "JAN").Value))
         mfrm.mrsMEISAI.ActiveMRowIndex = 0
         mfrm.mrsMEISAI.ActiveCellKey = "KOSU"
         subType(mfrm.mrsMEISAI, "5")
-        mfrm.CntFP.cntFkey_Down_Chk(12)
+        mfrm.CntFP.cntFkey_Down_Chk(PF12)
         Assert.Empty(mlstMsg)
         Assert.Equal("5/1", CStr(TestEnv.Scalar(C_SITZT, 101)))
         Assert.Equal(lngSEQ & "/5/7500", CStr(TestEnv.Scalar("SELECT SEQ || '/' || KOSU || '/' || DKEI FROM SITZM WHERE DENP = :DENP AND GYO = :GYO", 101, 1)))
@@ -45,10 +45,10 @@ Public Class JobChangeTests
     <Fact>
     Public Sub 削除_F8で読んだ伝票はF12で削除され数えられない()
         subSave(102)
-        mfrm.CntFP.cntFkey_Down_Chk(8)
+        mfrm.CntFP.cntFkey_Down_Chk(PF8)
         subHead("102")
         Assert.Equal(2D, CDec(mfrm.mrsMEISAI.Item(0, "KOSU").Value))
-        mfrm.CntFP.cntFkey_Down_Chk(12)
+        mfrm.CntFP.cntFkey_Down_Chk(PF12)
         Assert.Empty(mlstMsg)
         Assert.NotEqual(0L, CLng(TestEnv.Scalar("SELECT DELDATE FROM SITZT WHERE DENP = :DENP", 102)))
         mfrm.txtSiire.Text = "1" : mfrm.txtDenp.Text = "102"
@@ -64,7 +64,7 @@ Public Class JobChangeTests
                                   itmTitle = frm.Viewer1.Document.Pages.Single.Items.Single(Function(x) x.Name = "txtTitle")
                                   frm.Controls.OfType(Of Panel).First.Controls.OfType(Of Button).First(Function(b) b.Text = "印刷(F9)").PerformClick()
                               End Sub)
-        mfrm.CntFP.cntFkey_Down_Chk(9)
+        mfrm.CntFP.cntFkey_Down_Chk(PF9)
         Assert.Empty(mlstMsg)
         Assert.Equal("2/0", CStr(TestEnv.Scalar(C_SITZT, 103)))
 
@@ -98,7 +98,7 @@ Public Class JobChangeTests
     Public Sub 印刷対象解除_F15の確認にはいで印刷待ちが外れる()
         subSave(104)
         mdlgMsgAnswer = DialogResult.Yes
-        mfrm.CntFP.cntFkey_Down_Chk(15)
+        mfrm.CntFP.cntFkey_Down_Chk(PF15)
         Assert.Single(mlstMsg)
         Assert.Equal("2/0", CStr(TestEnv.Scalar(C_SITZT, 104)))
     End Sub

@@ -19,7 +19,7 @@ Public Class JobEntryTests
         Assert.Equal({"仕入 入力", "SAMPLE_APP", "Ver " & mfrm.ProductVersion, "店舗番号:", "1", "端末番号:", "1", "担当者:", "1", "山田　太郎"}, strHead)
         Assert.Equal("MT0322仕入入力", mfrm.Text)
         Assert.Equal("F1" & vbCrLf & "終了", mfrm.CntFP.Controls.OfType(Of Button).First.Text)
-        Assert.Equal({True, False}, {mfrm.CntFP.mcntFPintF_FUNC(1), mfrm.CntFP.mcntFPintF_FUNC(12)})
+        Assert.Equal({True, False}, {mfrm.CntFP.mcntFPintF_FUNC(PF1), mfrm.CntFP.mcntFPintF_FUNC(PF12)})
 
         '設定の担当者 99 は未登録：担当者参照で 1 を選ぶ
         Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
@@ -48,7 +48,7 @@ Public Class JobEntryTests
             Application.DoEvents()
             Assert.Equal({"2", "支店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
             Assert.False(frm.txtTenpo.Enabled)
-            frm.CntFP.cntFkey_Down_Chk(3)
+            frm.CntFP.cntFkey_Down_Chk(PF3)
             Application.DoEvents()
             Assert.Equal({"2", "支店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
         End Using
@@ -76,7 +76,7 @@ Public Class JobEntryTests
         Assert.Equal("5,400", mfrm.lblTDkei.Text)
         Assert.Empty(mlstMsg)
 
-        subF(12)
+        subF(PF12)
         Assert.Empty(mlstMsg)
         Assert.Equal(2L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = :DENP", lngDenp))
         Assert.Equal("5400/初回入荷", TestEnv.Scalar("SELECT TDKEIN || '/' || TRIM(MEMO) FROM SITZT WHERE DENP = :DENP", lngDenp))
@@ -94,7 +94,7 @@ Public Class JobEntryTests
         subType(mfrm.txtH_Denp, "77")
         Assert.Equal({"4", "1", "東京衣料"}, {mfrm.lblTkosu.Text, mfrm.txtSiire.Text, mfrm.lblSiireNM.Text})
         subType(mfrm.txtDenp, "")                       '伝票番号は空白で Enter（自動採番）
-        subF(12)
+        subF(PF12)
         Assert.Empty(mlstMsg)
         Assert.Equal("4/" & Format(Today, "yyyyMMdd"), CStr(TestEnv.Scalar("SELECT SIKOSU || '/' || SIENDDATE FROM HACYM WHERE DENP = :DENP", 77)))
     End Sub
@@ -114,7 +114,7 @@ Public Class JobEntryTests
         subType(mfrm.mrsMEISAI, "4901234567894")
         subType(mfrm.mrsMEISAI, "2")
         TestEnv.Insert("SITZT", "KAISYA, S_DATE, TENPO, KUBN, SIIRE, SEQ, DDATE, DENP", 1, 20250401, 1, 1, 1, 99, fncCheck_CInt(mfrm.txtDDate.Text), 500)
-        subF(12)
+        subF(PF12)
         Assert.Equal("既にこの伝票はあります。 処理を中止します。", mlstMsg.Last)     'タグ番号の問いの後
         Assert.Equal(0L, TestEnv.Scalar("SELECT COUNT(*) FROM SITZM WHERE DENP = :DENP", 500))
     End Sub
@@ -123,13 +123,13 @@ Public Class JobEntryTests
     Public Sub F3は入力を中止して画面を戻し_F1は担当者を設定に書いて接続を閉じる()
         subHead()
         subType(mfrm.mrsMEISAI, "4901234567894")
-        subF(3)
+        subF(PF3)
         Assert.Equal({"", "", "0"}, {mfrm.txtSiire.Text, mfrm.txtDenp.Text, CStr(mfrm.mrsMEISAI.MaxMRows)})
         Assert.True(mfrm.txtSiire.Enabled)
 
         TestEnv.Insert("TANTO", "KAISYA, CD, NM, PASSWORD, TLEVEL", 1, 7, "鈴木", 0, 9)
         glngIni担当者 = 7                                 '担当者変更（F13）の後
-        subF(1)
+        subF(PF1)
         Assert.False(mfrm.Visible)
         Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "共通設定.xml")
         Assert.Contains("<Xml担当者>7<", IO.File.ReadAllText(strIni))
@@ -141,7 +141,7 @@ Public Class JobEntryTests
             frm.Show()
             Application.DoEvents()
             Assert.Equal(ConnectionState.Open, gobjCommDB.mcnnMate.State)
-            frm.CntFP.cntFkey_Down_Chk(1)
+            frm.CntFP.cntFkey_Down_Chk(PF1)
         End Using
         Assert.Equal(ConnectionState.Closed, gobjCommDB.mcnnMate.State)
         Assert.Empty(mlstMsg)
