@@ -479,7 +479,7 @@ Partial Public Class frmMT0322
             mblnERR_On = True
         Else
             valueCode = NnsTxt.Text
-            strLocMsg = fncGetNM_MyTable(dtb, (valueCode))
+            strLocMsg = fncGetNM_MyTable(dtb, valueCode)
             If strLocMsg <> "未登録" Then
                 NnsTxt.Text = valueCode.ToString
                 mblnERR_On = False

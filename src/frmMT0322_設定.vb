@@ -8,9 +8,9 @@ Option Explicit On
 Public Class frmMT0322_設定
     Inherits Form
 
-    Private WithEvents dgv項目 As New DataGridView
+    Private dgv項目 As New DataGridView
     Private WithEvents btnOK As New Button
-    Private WithEvents btnCancel As New Button
+    Private btnCancel As New Button
 
     Public Sub New()
         Me.Text = "画面設定"
