@@ -448,9 +448,9 @@ Partial Public Class frmMT0322
 
     '売上金額()(外税・非課税で金額から発生)
     Private Sub subCell_UKIN(ByVal intMRow As Integer, ByVal decUKINN As Decimal)
-        Dim intDENDATE As Integer '2014/05/28
+        Dim intS_DATE As Integer '2014/05/28
         ' Sales amounts take their date from txtSDate, while purchase amounts use txtDDate.
-        intDENDATE = fncCheck_CInt(txtSDate.Text)
+        intS_DATE = fncCheck_CInt(txtSDate.Text)
         Dim decUKINS As Decimal '2014/04/28
         Dim strMsg As String
         gudtMeisai(intMRow + 1).decUKIN = decUKINN
@@ -458,7 +458,7 @@ Partial Public Class frmMT0322
             ' Classes 0 and 1 both calculate the tax-included sales amount from the entered
             ' amount.
             Case 0, 1 '内税　　10円    売上金額から売上計算:発生する   
-                decUKINS = modMyTool.fncGet税込額(gudtMeisai(intMRow + 1).decUKIN, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
+                decUKINS = modMyTool.fncGet税込額(gudtMeisai(intMRow + 1).decUKIN, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intS_DATE)
                 GoTo L10
             Case 2  '非課税
                 decUKINS = decUKINN
@@ -487,14 +487,14 @@ L10:
 
     '売上金額()(外税・非課税で金額から発生)
     Private Sub subCell_UKINS(ByVal intMRow As Integer, ByVal decUKINN As Decimal)
-        Dim intDENDATE As Integer '2014/04/28
-        intDENDATE = fncCheck_CInt(txtSDate.Text)
+        Dim intS_DATE As Integer '2014/04/28
+        intS_DATE = fncCheck_CInt(txtSDate.Text)
         Dim decUKIN As Decimal '2014/04/28
         Dim strMsg As String
         gudtMeisai(intMRow + 1).decUKINS = decUKINN
         Select Case gudtMeisai(intMRow + 1).intTAXKUBN
             Case 0, 1 ' 売上計算:発生する   
-                decUKIN = modMyTool.fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intDENDATE)
+                decUKIN = modMyTool.fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON, intS_DATE)
                 GoTo L10
             Case 2  '非課税
                 decUKIN = decUKINN
